@@ -160,6 +160,24 @@ Public Class EditorBda
 
     End Function
 
+    ''' <summary>
+    ''' Igual que InsertSql2, con los valores de las marcas ? de la instrucción, en su orden.
+    ''' </summary>
+    Friend Function InsertSql2(ByVal asSql As String, ByVal ParamArray valores() As Object) As Boolean
+
+        _miCommand.Parameters.Clear()
+        For Each valor As Object In valores
+            _miCommand.Parameters.AddWithValue("?", valor)
+        Next
+
+        Try
+            Return InsertSql2(asSql)
+        Finally
+            _miCommand.Parameters.Clear()
+        End Try
+
+    End Function
+
 
     Friend Function CompruebaVersionMashwin() As Integer
         Dim version As Single = 0

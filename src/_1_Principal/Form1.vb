@@ -221,7 +221,7 @@ Public Class Form1
 
         '***** //Reemplazo todas las líneas de las que he borrado observaciones (si hay cambios)
 
-        IO.File.WriteAllLines(_archivoAportaciones, arrayLineas.ToArray, Encoding.Default)
+        IO.File.WriteAllText(_archivoAportaciones, String.Join(vbCrLf, arrayLineas), Encoding.Default)
 
         ' The file is rewritten even when nothing was trimmed. The message appears only when rows
         ' were removed.

@@ -29,7 +29,7 @@ Public Class Calibracion
     Private _auxstrin As String = " "
     Public Sub InfoDesdeBd()
 
-        Dim Mybd As Bd = MyControlGlobal.BdMash
+        Dim Mybd As EditorBda = MyControlGlobal.BdMash
         Mybd.AbrirBda()
         Dim dt As DataTable = Mybd.DtConsultaBd("SELECT MW_Esquema.* FROM MW_Esquema WHERE (((MW_Esquema.Nivel)=8));", False)
         Mybd.CerrarBda()

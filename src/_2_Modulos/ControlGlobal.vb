@@ -124,7 +124,11 @@ Public Class ControlGlobal
         ReleaseObject(vbaModule)
         ReleaseObject(n_pestaña)
         'FIN del proceso de generacion de excel---------------------------
-        Process.Start(IO.Path.Combine(ruta, nomFile & ".xlsx"))
+        Try
+            Process.Start(IO.Path.Combine(ruta, nomFile & ".xlsx"))
+        Catch ex As Exception
+            MsgBox("El libro se ha guardado en " & IO.Path.Combine(ruta, nomFile & ".xlsx") & ", pero no se ha podido abrir.")
+        End Try
     End Sub
 
     'Zona de clases privadas----------------------------------------------

@@ -95,7 +95,7 @@ Public Class SeleccionSeries
                 ' Trailing tabs or spaces would add empty fields to the split and break the column
                 ' count check.
                 linea = linea.TrimEnd(ControlChars.Tab)
-                linea = linea.TrimEnd(ControlChars.Space)
+                linea = linea.TrimEnd(" "c)
                 vect(i) = linea
             Next
             Dim dato() As String = Split(CStr(vect(5)), vbTab)
@@ -367,6 +367,7 @@ Public Class SeleccionSeries
         Dim newArchAporta As String = Path.Combine(newFolderPath, "caudalem.dat")
         Try
             Using sw_aport As New System.IO.StreamWriter(newArchAporta, False, System.Text.Encoding.Default)
+                sw_aport.NewLine = vbCrLf
 
                 Dim vect() As Object = Split(_sLine, vbCrLf)
 

@@ -43,7 +43,7 @@ Public Class Tipificacion
                 Dim Tipificar As New ResultTipificacion With {
                         .VectNames = Me.VectNames,
                         .IntCorr = Me.TB_Correlograma.Text,
-                        .Parent = MASHwin2_0.Form1.SplitContainer1.Panel2,
+                        .Parent = MASHwin2_0._1_Principal.Form1.SplitContainer1.Panel2,
                         .Dock = DockStyle.Fill
                     }
 
@@ -229,7 +229,7 @@ Public Class Tipificacion
         Dim Tipificar As New ResultTipificacion With {
                        .VectNames = Me.VectNames,
                         .IntCorr = Me.TB_Correlograma.Text,
-                        .Parent = MASHwin2_0.Form1.SplitContainer1.Panel2,
+                        .Parent = MASHwin2_0._1_Principal.Form1.SplitContainer1.Panel2,
                         .Dock = DockStyle.Fill
                         }
 
