@@ -1,0 +1,170 @@
+Imports System.IO.Compression
+Imports System.Text
+Imports MASHwin2_0._2_Modulos
+
+''' <summary>
+''' Trabajos del proyecto: arranque, proyecto nuevo, apertura, selección de series, renombrar y
+''' borrar nodos, y exportación a Excel de una pantalla de resultados.
+''' </summary>
+Public Class PruebasProyecto
+
+    <Fact>
+    Public Sub ArrancaConElTextoDeInicio()
+        Dim f = Arranca()
+        Assert.Equal(MASHwin2_0.My.Resources.Info_Inicio, f.RTB_Info.Text)
+        Assert.False(String.IsNullOrEmpty(f.RTB_Info.Text))
+    End Sub
+
+    <Fact>
+    Public Sub NuevoProyectoCreaCarpetaBaseDeDatosYRecortaLasAportaciones()
+        Dim trabajo = CarpetaNueva()
+        Dim aport = EscribeAportaciones(trabajo, {"Rio A", "Rio B", "Rio C"}, 3)
+        Arranca()
+        Dim textos = ConDialogos(Sub() Principal.NuevoProyectoToolStripMenuItem.PerformClick(), Proyecto("Demo", trabajo, aport))
+
+        Dim carpeta = Path.Combine(trabajo, "Demo")
+        Dim msw = Path.Combine(carpeta, "Demo.msw")
+        Assert.True(File.Exists(msw))
+        Dim datos = Consulta(msw, "SELECT Nombre, Arch_estaciones FROM MW_DatosGenerales WHERE Id='" & Guid.Empty.ToString & "'")
+        Assert.Equal("Demo", datos.Rows(0)("Nombre"))
+        Assert.Equal("aportaciones.txt", datos.Rows(0)("Arch_estaciones"))
+        ' CompruebaVersionMashwin deja la versión 2.1 y MW_Esquema con Id_parent.
+        Assert.Equal(2.1, CDbl(Consulta(msw, "SELECT Version FROM Modelos WHERE CodModelo=12").Rows(0)(0)), 3)
+        Assert.True(Consulta(msw, "SELECT * FROM MW_Esquema").Columns.Contains("Id_parent"))
+
+        ' La copia del proyecto va de octubre a septiembre; el original queda igual.
+        Assert.Contains(textos, Function(t) t.StartsWith("Borrados registros"))
+        Dim lineas = Split(File.ReadAllText(Path.Combine(carpeta, "aportaciones.txt"), Encoding.Default).TrimEnd(vbCr, vbLf), vbCrLf)
+        Assert.Equal(5 + 36, lineas.Length)
+        Assert.Equal("10", lineas(5).Split(vbTab)(1))
+        Assert.Equal("9", lineas.Last.Split(vbTab)(1))
+        Assert.Equal(5 + 38, File.ReadAllLines(aport).Length)
+
+        Dim sel = Pantalla(Of SeleccionSeries)()
+        Assert.Equal({"Rio A", "Rio B", "Rio C"}, sel.CLB_Series.Items.Cast(Of String).ToArray)
+        Assert.Equal("0 Demo", Arbol().Single)
+    End Sub
+
+    <Fact>
+    Public Sub NuevoProyectoSinNombreSeRechaza()
+        Dim trabajo = CarpetaNueva()
+        Dim aport = EscribeAportaciones(trabajo, {"S1"}, 1)
+        Arranca()
+        Dim cancela As Action(Of Form) = Sub(f) f.Close()
+        Dim textos = ConDialogos(Sub() Principal.NuevoProyectoToolStripMenuItem.PerformClick(),
+                                 Proyecto("", trabajo, aport), Nothing, cancela)
+        Assert.Equal("Es obligatorio indicar un nombre para el proyecto.", textos(1))
+        Assert.Empty(Directory.GetDirectories(trabajo))
+        Assert.Equal(0, Principal.TreeView1.Nodes.Count)
+        Assert.Equal(MASHwin2_0.My.Resources.Info_Inicio, Principal.RTB_Info.Text)
+    End Sub
+
+    <Fact>
+    Public Sub SeleccionarSeriesEscribeCaudalemYAnadeOpcion()
+        Dim carpeta = CreaProyecto("Sel")
+        ' Sin ninguna marcada se rechaza.
+        Dim textos = ConDialogos(Sub() SeleccionaSeries())
+        Assert.Equal({"Es necesario seleccionar al menos una estación."}, textos)
+        Assert.False(Directory.Exists(Path.Combine(carpeta, "Rama1")))
+
+        ConDialogos(Sub() SeleccionaSeries(0, 2))
+        Assert.Equal({"0 Sel", "1 Opc. Modelación 1"}, Arbol())
+        Dim caudalem = File.ReadAllText(Path.Combine(carpeta, "Rama1", "caudalem.dat"), Encoding.Default)
+        Dim lineas = Split(caudalem.TrimEnd(vbCr, vbLf), vbCrLf)
+        Assert.Equal("2", lineas(3))
+        Assert.Equal("""AÑO""" & vbTab & """MES""" & vbTab & """S1""" & vbTab & """S3""", lineas(4))
+        Dim origen = File.ReadAllLines(Path.Combine(carpeta, "aportaciones.txt"), Encoding.Default)(5).Split(vbTab)
+        Dim fila = lineas(5).Split(vbTab)
+        Assert.Equal({origen(0), origen(1), CStr(CDbl(origen(2))), CStr(CDbl(origen(4)))}, fila)
+        Assert.Equal(5 + 36, lineas.Length)
+        Dim esquema = Consulta(Path.Combine(carpeta, "Sel.msw"), "SELECT Nivel, Opc_Cadena, Nombre_Nodo FROM MW_Esquema")
+        Assert.Equal("0,2", esquema.Rows(0)("Opc_Cadena"))
+    End Sub
+
+    <Fact>
+    Public Sub AbrirProyectoReconstruyeElArbol()
+        Dim carpeta = CreaProyecto("Abrir")
+        ConDialogos(Sub() SeleccionaSeries(1))
+        ConDialogos(Sub() SeleccionaSeries(0, 1, 2))
+        Dim antes = Arbol()
+
+        AbreProyecto(Path.Combine(carpeta, "Abrir.msw"))
+        Assert.Equal(antes, Arbol())
+        Principal.TreeView1.SelectedNode = Principal.TreeView1.Nodes(0).Nodes(1)
+        Assert.Equal(3, Pantalla(Of OpModelacion)().LB_Estac.Items.Count)
+        Principal.TreeView1.SelectedNode = Principal.TreeView1.Nodes(0).Nodes(0)
+        Assert.Equal({"S2"}, Pantalla(Of OpModelacion)().LB_Estac.Items.Cast(Of String).ToArray)
+    End Sub
+
+    <Fact>
+    Public Sub RenombrarYBorrarNodosQuedanEnLaBaseDeDatos()
+        Dim carpeta = CreaProyecto("Nodos")
+        Dim msw = Path.Combine(carpeta, "Nodos.msw")
+        ConDialogos(Sub() SeleccionaSeries(0))
+        ConDialogos(Sub() SeleccionaSeries(1))
+        Dim tv = Principal.TreeView1
+
+        ' Renombrar: el evento AfterLabelEdit del árbol, como al editar la etiqueta.
+        Dim renombra = Sub(nodo As TreeNode, texto As String)
+                           tv.SelectedNode = nodo
+                           GetType(TreeView).GetMethod("OnAfterLabelEdit", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                               Invoke(tv, {New NodeLabelEditEventArgs(nodo, texto)})
+                       End Sub
+        renombra(tv.Nodes(0).Nodes(0), "Cuenca alta")
+        renombra(tv.Nodes(0), "Proyecto 'Nodos'")
+        Assert.Equal("Cuenca alta", Consulta(msw, "SELECT Nombre_Nodo FROM MW_Esquema WHERE Id_nodo='" & tv.Nodes(0).Nodes(0).Tag.ToString & "'").Rows(0)(0))
+        Assert.Equal("Proyecto 'Nodos'", Consulta(msw, "SELECT Nombre FROM MW_DatosGenerales WHERE Id='" & Guid.Empty.ToString & "'").Rows(0)(0))
+
+        ' Borrar el segundo: sus filas y su carpeta desaparecen; el primero queda.
+        Dim nodo2 = tv.Nodes(0).Nodes(1)
+        Dim id2 = nodo2.Tag.ToString
+        tv.SelectedNode = nodo2
+        ConDialogos(Sub() Principal.BorrarElementoToolStripMenuItem.PerformClick(), Si)
+        Assert.False(Directory.Exists(Path.Combine(carpeta, "Rama2")))
+        Assert.True(Directory.Exists(Path.Combine(carpeta, "Rama1")))
+        Assert.Equal(0, Consulta(msw, "SELECT * FROM MW_Esquema WHERE Id_nodo='" & id2 & "'").Rows.Count)
+        Assert.Equal(0, Consulta(msw, "SELECT * FROM MW_DatosGenerales WHERE Id='" & id2 & "'").Rows.Count)
+        Assert.Equal(1, Consulta(msw, "SELECT * FROM MW_Esquema").Rows.Count)
+
+        ' La raíz no se borra.
+        tv.SelectedNode = tv.Nodes(0)
+        Assert.Equal({"No se puede eliminar este nodo."}, ConDialogos(Sub() Principal.BorrarElementoToolStripMenuItem.PerformClick()))
+
+        AbreProyecto(msw)
+        Assert.Equal({"0 Proyecto 'Nodos'", "1 Cuenca alta"}, Arbol())
+    End Sub
+
+    <Fact>
+    Public Sub ExportarAExcelGuardaUnaHojaPorInforme()
+        Dim carpeta = CreaProyecto("Excel")
+        Dim msw = Path.Combine(carpeta, "Excel.msw")
+        ConDialogos(Sub() SeleccionaSeries(0, 1))
+        ' Un nodo de resultados de estadísticos guardado, que se reconstruye al abrir el proyecto.
+        Dim bd As New MASHwin2_0._1_Principal.EditorBda(msw, 0)
+        bd.AbrirBda()
+        bd.InsertSql2("INSERT INTO MW_Esquema(Id_nodo, Id_Parent, Nivel, Opc_Indice, Opc_Cadena, Nombre_Nodo) VALUES (?, ?, 2, 0, '', 'Resultados Est. 1')",
+                      Guid.NewGuid.ToString, Principal.TreeView1.Nodes(0).Nodes(0).Tag.ToString)
+        bd.CerrarBda()
+        File.WriteAllText(Path.Combine(carpeta, "Rama1", "Estqmhis.res"), "ESTADISTICOS" & vbCrLf & "OCT" & vbTab & "12.5" & vbTab & "3.25" & vbCrLf, Encoding.Default)
+        File.WriteAllText(Path.Combine(carpeta, "Rama1", "Atcqmhis.res"), "CORRELOGRAMA" & vbCrLf & "1" & vbTab & "0.5" & vbCrLf, Encoding.Default)
+
+        AbreProyecto(msw)
+        Assert.Equal({"0 Excel", "1 Opc. Modelación 1", "2 Resultados Est. 1"}, Arbol())
+        Dim res = Pantalla(Of ResultEstadisticos)()
+        Assert.StartsWith("ESTADISTICOS", res.RichTextBox1.Text)
+        Dim textos = ConDialogos(Sub() res.BT_Excel.PerformClick())
+
+        Dim libro = Directory.GetFiles(Path.Combine(carpeta, "Rama1"), "*.xlsx").Single
+        Using zip As New ZipArchive(File.OpenRead(libro))
+            Dim hojas = New StreamReader(zip.GetEntry("xl/workbook.xml").Open).ReadToEnd
+            Assert.Contains("Estqmhis.res", hojas)
+            Assert.Contains("Atcqmhis.res", hojas)
+            Assert.Equal(2, zip.Entries.Where(Function(e) e.FullName.StartsWith("xl/worksheets/")).Count)
+            Dim celdas = String.Join("", zip.Entries.Where(Function(e) e.FullName.StartsWith("xl/worksheets/")).Select(Function(e) New StreamReader(e.Open).ReadToEnd))
+            Assert.Contains("12.5", celdas)
+            Assert.Contains("CORRELOGRAMA", celdas)
+        End Using
+        Assert.True(textos.Count <= 1)
+    End Sub
+
+End Class
