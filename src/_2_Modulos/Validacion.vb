@@ -407,7 +407,7 @@ Namespace _2_Modulos
                         Else
                             sw.WriteLine("ESTADÍSTICOS PARA LA DESTIPIFICACIÓN")
                             If Me.Escala = "mensual" Then
-                                apoCadenaEstad = IO.Path.Combine(rutamasMDatosSin, "Mdtnormn.$$$")
+                                apoCadenaEstad = IO.Path.Combine(rutamasMDatosSin, "MDTNORMN.$$$")
                             Else
                                 apoCadenaEstad = IO.Path.Combine(rutamasMDatosSin, "Estadqan.res")
                             End If
@@ -764,7 +764,7 @@ Namespace _2_Modulos
                         Else
                             sw.WriteLine("ESTADÍSTICOS PARA LA DESTIPIFICACIÓN")
                             If Me.Escala = "mensual" Then
-                                apoCadenaEstad = IO.Path.Combine(rutamasMDatosSin, "Mdtnormn.$$$")
+                                apoCadenaEstad = IO.Path.Combine(rutamasMDatosSin, "MDTNORMN.$$$")
                             Else
                                 apoCadenaEstad = IO.Path.Combine(rutamasMDatosSin, "Estadqan.res")
                             End If
@@ -959,7 +959,7 @@ Namespace _2_Modulos
                     Dim apoSplit() As String = Split(archivo, vbCrLf)
                     For i = 0 To Me.VectNames.Length - 1
                         For j = 0 To 11
-                            ' Mdtnormn.$$$ holds one 14-line block per station: two header lines,
+                            ' MDTNORMN.$$$ holds one 14-line block per station: two header lines,
                             ' then twelve monthly lines. The index 2*(i+1) + j + 12*i reduces to
                             ' 14*i + 2 + j. For example, station 0 reads split elements 2 to 13
                             ' and station 1 reads elements 16 to 27.
@@ -1019,6 +1019,7 @@ Namespace _2_Modulos
 
             Me._apotable.Columns.Add("Name", Type.GetType("System.String"))
             Me._apotable.Columns.Add("Value1", Type.GetType("System.Double"))
+            If Me.ModeloArma = 2 Then Me._apotable.Columns.Add("Value2", Type.GetType("System.Double"))
             Me.DG_caudales.DataSource = Me._apotable
             Me.DG_caudales.Columns(0).ReadOnly = True
             Me.DG_caudales.RowHeadersVisible = False
@@ -1047,7 +1048,6 @@ Namespace _2_Modulos
             ' Column 2 exists only for AR(2) and starts grey and read-only. CellFormatting unlocks
             ' the rows that need a month/year -1 value.
             If Me.ModeloArma = 2 Then
-                Me._apotable.Columns.Add("Value2", Type.GetType("System.Double"))
                 If Me.Escala = "mensual" Then
                     Me.DG_caudales.Columns(2).HeaderText = String.Format("mes -1, AR(2)")
                 Else
