@@ -145,7 +145,6 @@ Namespace Microsoft.Office.Interop.Excel
     Public Class Sheets
         Private ReadOnly _libro As Workbook
         Friend ReadOnly Lista As New List(Of Worksheet)
-        Private _contador As Integer
 
         Friend Sub New(ByVal libro As Workbook)
             _libro = libro
@@ -153,31 +152,19 @@ Namespace Microsoft.Office.Interop.Excel
 
         'Hoja nueva "HojaN" delante de la hoja activa, como hace Excel; pasa a ser la activa
         Public Function Add() As Worksheet
-            Dim nombre As String
-            Do
-                _contador += 1
-                nombre = "Hoja" & _contador
-            Loop While Buscar(nombre) IsNot Nothing
-            Dim hoja As New Worksheet(_libro, nombre)
+            Dim hoja As New Worksheet(_libro) With {.Name = "Hoja" & (Lista.Count + 1)}
             Dim pos = If(_libro.ActiveSheet Is Nothing, 0, Lista.IndexOf(_libro.ActiveSheet))
             Lista.Insert(pos, hoja)
             _libro.ActiveSheet = hoja
             Return hoja
         End Function
 
-        'Hoja por posición (base 1) o por nombre
+        'Hoja por posición (base 1)
         Default Public ReadOnly Property Item(ByVal Index As Object) As Worksheet
             Get
-                Dim hoja = If(TypeOf Index Is String, Buscar(CStr(Index)), Nothing)
-                If hoja Is Nothing AndAlso Not TypeOf Index Is String AndAlso CInt(Index) >= 1 AndAlso CInt(Index) <= Lista.Count Then hoja = Lista(CInt(Index) - 1)
-                If hoja Is Nothing Then Throw New COMException("Índice no válido: " & CStr(Index))
-                Return hoja
+                Return Lista(CInt(Index) - 1)
             End Get
         End Property
-
-        Friend Function Buscar(ByVal nombre As String) As Worksheet
-            Return Lista.Find(Function(h) String.Equals(h.Name, nombre, StringComparison.OrdinalIgnoreCase))
-        End Function
 
         'Borra la hoja; se activa la siguiente, o la anterior si era la última. Un libro no se queda sin hojas.
         Friend Sub Borrar(ByVal hoja As Worksheet)
@@ -190,29 +177,16 @@ Namespace Microsoft.Office.Interop.Excel
 
     Public Class Worksheet
         Private ReadOnly _libro As Workbook
-        Private _nombre As String
         'Filas de celdas desde A1: Double o String (Nothing = celda vacía)
         Private ReadOnly _filas As New List(Of List(Of Object))
 
-        Friend Sub New(ByVal libro As Workbook, ByVal nombre As String)
+        Friend Sub New(ByVal libro As Workbook)
             _libro = libro
-            _nombre = nombre
         End Sub
 
         Public Property Visible As XlSheetVisibility = XlSheetVisibility.xlSheetVisible
 
-        'Nombre de pestaña con las reglas de Excel: 1 a 31 caracteres, sin : \ / ? * [ ], sin repetir
         Public Property Name As String
-            Get
-                Return _nombre
-            End Get
-            Set(value As String)
-                Dim otra = _libro.Worksheets.Buscar(value)
-                If String.IsNullOrEmpty(value) OrElse value.Length > 31 OrElse value.IndexOfAny(":\/?*[]".ToCharArray()) >= 0 OrElse
-                   (otra IsNot Nothing AndAlso otra IsNot Me) Then Throw New COMException("Nombre de hoja no válido: " & value)
-                _nombre = value
-            End Set
-        End Property
 
         Public Sub Activate()
             _libro.ActiveSheet = Me
@@ -262,12 +236,10 @@ Namespace Microsoft.Office.Interop.Excel
             Return lista
         End Function
 
-        'Número si lo es (también con el signo menos detrás), si no, texto
+        'Número si lo es, si no, texto
         Private Shared Function Valor(ByVal texto As String) As Object
             Dim d As Double
-            If texto = "" Then Return Nothing
-            Dim estilo = NumberStyles.Float Or NumberStyles.AllowTrailingSign
-            If Double.TryParse(texto, estilo, CultureInfo.InvariantCulture, d) AndAlso Not Double.IsNaN(d) AndAlso Not Double.IsInfinity(d) Then Return d
+            If Double.TryParse(texto, NumberStyles.Float, CultureInfo.InvariantCulture, d) AndAlso Not Double.IsNaN(d) AndAlso Not Double.IsInfinity(d) Then Return d
             Return texto
         End Function
 
