@@ -494,7 +494,7 @@ Public Class Form1
             End If
 
             ' The node is removed from the tree only after its database rows and folders.
-            TreeView1.Nodes.Remove(tresNodActual)
+            tresNodActual.Remove()
         End If
 
 

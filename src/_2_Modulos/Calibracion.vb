@@ -58,10 +58,10 @@ Public Class Calibracion
                         ' index.
                         CLB_Principales.SetItemChecked(CDbl(npi(j)) - 1, True)
                         CB_principales.Items.Add(CLB_Principales.Items(CDbl(npi(j)) - 1))
-                        ' Group fields exist only after position 3. A saved spatial string with no
-                        ' secondaries has just four fields.
-                        If strs.Length > 4 Then
-                            Dim ns() As String = Split(strs(4 + j), " ")
+                        ' Group fields follow position 3, one per principal; an empty field (or a
+                        ' missing last one) is a group with no secondaries.
+                        If strs.Length > 4 + j Then
+                            Dim ns() As String = strs(4 + j).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
                             For i = 0 To ns.Length - 1
                                 ' ID_Principal is stored as the zero-based VectNames index, the
                                 ' same form Button1_Click and EscrituraDglanes use.
@@ -351,19 +351,19 @@ sigiter:
             End If
         Next i
 
-        ' Removing an item from LB_Sin shrinks SelectedItems, so index 0 always holds the next
-        ' pending item and the loop ends when none remain.
-        While LB_Sin.SelectedItems.Count > 0
-            LB_Con.Items.Add(LB_Sin.SelectedItems(0))
-            _infotable.Rows.Add(ind, LB_Sin.SelectedItems(0))
+        ' The loop walks a copy of the selection taken before the first removal: Mono's ListBox
+        ' leaves stale selected indexes after an item is removed.
+        For Each seleccion In LB_Sin.SelectedItems.Cast(Of Object).ToArray
+            LB_Con.Items.Add(seleccion)
+            _infotable.Rows.Add(ind, seleccion)
             'Avoid _vector repited params
             For j = 0 To _vectNamesMod.Length - 1
-                If _vectNamesMod(j) = LB_Sin.SelectedItems(0) Then
+                If _vectNamesMod(j) = seleccion Then
                     _vectNamesMod(j) = ""
                 End If
             Next
-            LB_Sin.Items.Remove(LB_Sin.SelectedItems(0))
-        End While
+            LB_Sin.Items.Remove(seleccion)
+        Next
     End Sub
 
 
@@ -377,11 +377,12 @@ sigiter:
         ' LB_Sin is rebuilt at 666 from _vectNamesMod, so clearing it here loses nothing.
         LB_Sin.Items.Clear()
 
-        While LB_Con.SelectedItems.Count > 0
+        ' A copy of the selection, as in Button1_Click.
+        For Each seleccion In LB_Con.SelectedItems.Cast(Of Object).ToArray
             For i = 0 To VectNames.Length - 1
 
-                If VectNames(i) = LB_Con.SelectedItems(0) Then
-                    _vectNamesMod(i) = LB_Con.SelectedItems(0)
+                If VectNames(i) = seleccion Then
+                    _vectNamesMod(i) = seleccion
                     Exit For
                 End If
             Next i
@@ -389,15 +390,15 @@ sigiter:
 
                 ' Only the first row with this name is deleted. The GoTo leaves the loop right
                 ' after Delete.
-                If row.Item("Name_Second") = LB_Con.SelectedItems(0) Then
+                If row.Item("Name_Second") = seleccion Then
                     row.Delete()
                     GoTo sigiter
                 End If
 
             Next
 sigiter:
-            LB_Con.Items.Remove(LB_Con.SelectedItems(0))
-        End While
+            LB_Con.Items.Remove(seleccion)
+        Next
         For j = 0 To _vectNamesMod.Length - 1
             If _vectNamesMod(j) <> "" Then
                 LB_Sin.Items.Add(_vectNamesMod(j))
@@ -563,8 +564,9 @@ sigiter:
         ' spatial flag, temporal flag, principal positions, then one field of secondary positions
         ' per group. Example: _auxstrin "3 5,1 2,4," becomes "s,n,3 5,1 2,4", stored as "1,s,n,3
         ' 5,1 2,4". With no spatial grouping, the initial " " is dropped and the result is "n,n".
+        ' With it, a group with no secondaries stays as an empty field.
         _auxstrin = strspat & "," & strstemp & "," & _auxstrin.Remove(_auxstrin.Length - 1)
-        _auxstrin = _auxstrin.TrimEnd(","c)
+        If Not CB_Espacial.Checked Then _auxstrin = _auxstrin.TrimEnd(","c)
         MyControlGlobal.BdMash.AbrirBda()
 
         Dim sqli As String =

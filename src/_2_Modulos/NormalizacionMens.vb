@@ -67,7 +67,7 @@ Public Class NormalizacionMens
                 BT_Next.Enabled = False
 
                 'Añadimos un nodo al arbol que se puede seleccionar para ver los datos
-                Dim ResulNorm As TreeNode = MyTreeNodeSelect.Nodes.Add("Resultados Norm. " & MyTreeNodeSelect.Nodes.Count + 1)
+                Dim ResulNorm As TreeNode = MyTreeNodeSelect.Nodes.Add(Fila.Item("Nombre_Nodo"))
                 ResulNorm.Tag = MyGuid
                 ResulNorm.SelectedImageIndex = 9
                 ResulNorm.ImageIndex = 8

@@ -23,6 +23,8 @@ Public Class OpModelacion
                 ' Rows are added first and filled afterwards. The new-entry row stays last, so N
                 ' values give N+1 rows.
                 Dim CadUm() As String = Split(dr.Item("Opc_Cadena"), ",")
+                ' An empty first element means no thresholds, as Validacion reads the same field.
+                If CadUm(0) = "" Then CadUm = New String() {}
                 For i As Integer = 0 To CadUm.Length - 1
                     Me.DG_Umbrales.Rows.Add()
                 Next

@@ -245,10 +245,10 @@ Namespace _2_Modulos
                             ' principal station.
                             Dim apomasAUZ() As String = Split(MyControlGlobal.BdMash.StConsultaBd("SELECT MW_Esquema.Opc_Cadena FROM MW_Esquema WHERE (((MW_Esquema.Id_nodo)='" & aponodo.Parent.Tag.ToString() & "'));", False), ",")
                             For g = 0 To Split(apomasAUZ(3), " ").Length - 1
-                                Dim apoVecMasAUZ() As String = Split(apomasAUZ(g + 4), " ")
+                                Dim apoVecMasAUZ() As String = apomasAUZ(g + 4).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
                                 ' Each group line is the count of its secondary stations followed
                                 ' by their indices, tab-separated. For example, "2 4" is written
-                                ' as "2", tab, "2", tab, "4".
+                                ' as "2", tab, "2", tab, "4", and an empty group as "0".
                                 Dim apoStrVecMas As String = CStr(apoVecMasAUZ.Length)
                                 For j = 0 To apoVecMasAUZ.Length - 1
                                     apoStrVecMas = apoStrVecMas & vbTab & apoVecMasAUZ(j)
@@ -457,7 +457,7 @@ Namespace _2_Modulos
                             sw.WriteLine("NÚMERO DE ESTACIONES SECUNDARIAS (E.S) POR GRUPO -ORDEN DE LAS E.S")
                             Dim apomasAUZ() As String = Split(MyControlGlobal.BdMash.StConsultaBd("SELECT MW_Esquema.Opc_Cadena FROM MW_Esquema WHERE (((MW_Esquema.Id_nodo)='" & aponodo.Parent.Tag.ToString() & "'));", False), ",")
                             For g = 0 To Split(apomasAUZ(3), " ").Length - 1
-                                Dim apoVecMasAUZ() As String = Split(apomasAUZ(g + 4), " ")
+                                Dim apoVecMasAUZ() As String = apomasAUZ(g + 4).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
                                 Dim apoStrVecMas As String = CStr(apoVecMasAUZ.Length)
                                 For j = 0 To apoVecMasAUZ.Length - 1
                                     apoStrVecMas = apoStrVecMas & vbTab & apoVecMasAUZ(j)
@@ -695,7 +695,7 @@ Namespace _2_Modulos
                             sw.WriteLine("NÚMERO DE ESTACIONES SECUNDARIAS (E.S) POR GRUPO -ORDEN DE LAS E.S")
                             Dim apomasAUZ() As String = Split(MyControlGlobal.BdMash.StConsultaBd("SELECT MW_Esquema.Opc_Cadena FROM MW_Esquema WHERE (((MW_Esquema.Id_nodo)='" & aponodo.Parent.Tag.ToString() & "'));", False), ",")
                             For g = 0 To Split(apomasAUZ(3), " ").Length - 1
-                                Dim apoVecMasAUZ() As String = Split(apomasAUZ(g + 4), " ")
+                                Dim apoVecMasAUZ() As String = apomasAUZ(g + 4).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
                                 Dim apoStrVecMas As String = CStr(apoVecMasAUZ.Length)
                                 For j = 0 To apoVecMasAUZ.Length - 1
                                     apoStrVecMas = apoStrVecMas & vbTab & apoVecMasAUZ(j)
@@ -808,7 +808,7 @@ Namespace _2_Modulos
                             sw.WriteLine("NÚMERO DE ESTACIONES SECUNDARIAS (E.S) POR GRUPO -ORDEN DE LAS E.S")
                             Dim apomasAUZ() As String = Split(MyControlGlobal.BdMash.StConsultaBd("SELECT MW_Esquema.Opc_Cadena FROM MW_Esquema WHERE (((MW_Esquema.Id_nodo)='" & aponodo.Parent.Tag.ToString() & "'));", False), ",")
                             For g = 0 To Split(apomasAUZ(3), " ").Length - 1
-                                Dim apoVecMasAUZ() As String = Split(apomasAUZ(g + 4), " ")
+                                Dim apoVecMasAUZ() As String = apomasAUZ(g + 4).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
                                 Dim apoStrVecMas As String = CStr(apoVecMasAUZ.Length)
                                 For j = 0 To apoVecMasAUZ.Length - 1
                                     apoStrVecMas = apoStrVecMas & vbTab & apoVecMasAUZ(j)
@@ -1045,8 +1045,8 @@ Namespace _2_Modulos
                     End Select
             End Select
 
-            ' Column 2 exists only for AR(2) and starts grey and read-only. CellFormatting unlocks
-            ' the rows that need a month/year -1 value.
+            ' Column 2 exists only for AR(2) and starts grey. CellFormatting whitens the rows that
+            ' need a month/year -1 value; the others are locked once _vectAuz is known.
             If Me.ModeloArma = 2 Then
                 If Me.Escala = "mensual" Then
                     Me.DG_caudales.Columns(2).HeaderText = String.Format("mes -1, AR(2)")
@@ -1054,7 +1054,6 @@ Namespace _2_Modulos
                     Me.DG_caudales.Columns(2).HeaderText = String.Format("año -1, AR(2)")
                 End If
 
-                Me.DG_caudales.Columns(2).ReadOnly = True
                 Me.DG_caudales.Columns(2).DefaultCellStyle.BackColor = Color.LightGray
             End If
 
@@ -1075,6 +1074,13 @@ Namespace _2_Modulos
                 ' space-separated 1-based indices into VectNames. Without spatial disaggregation
                 ' _vectAuz stays Nothing.
                 Me._vectAuz = Split(apoStrAux(3), " ")
+            End If
+            ' Mono's grid keeps every cell of a read-only column read-only, so column 2 stays
+            ' editable and only the rows of stations that are not principal are locked.
+            If Me.ModeloArma = 2 AndAlso Me._vectAuz IsNot Nothing Then
+                For i = 0 To Me.DG_caudales.Rows.Count - 1
+                    Me.DG_caudales.Item(2, i).ReadOnly = Array.IndexOf(Me._vectAuz, CStr(i + 1)) < 0
+                Next
             End If
 
             ' caudalem.dat is read from the ancestor six levels above the selected node.

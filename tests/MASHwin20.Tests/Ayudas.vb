@@ -140,6 +140,14 @@ Friend Module Ayudas
         ConDialogos(Sub() GetType(Form1).GetMethod("CargarProyecto", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing))
     End Sub
 
+    ''' <summary>Renombra un nodo como al editar su etiqueta: el evento AfterLabelEdit y el texto nuevo.</summary>
+    Friend Sub Renombra(nodo As TreeNode, texto As String)
+        Principal.TreeView1.SelectedNode = nodo
+        GetType(TreeView).GetMethod("OnAfterLabelEdit", BindingFlags.NonPublic Or BindingFlags.Instance).
+            Invoke(Principal.TreeView1, {New NodeLabelEditEventArgs(nodo, texto)})
+        nodo.Text = texto
+    End Sub
+
     Friend Function Consulta(rutaMsw As String, sql As String) As DataTable
         Dim bd As New EditorBda(rutaMsw, 0)
         bd.AbrirBda()

@@ -277,18 +277,63 @@ Public Class PruebasCalculo
 
     <Fact>
     Public Sub ProyectoCompletoSeReabreConTodosSusNiveles()
-        Dim carpeta = ProyectoConSeries("Todo", 8, 0, 1, 2)
+        Dim carpeta = CreaProyecto("Todo", {"S1", "S2", "S3", "S4"}, 8)
+        ConDialogos(Sub() SeleccionaSeries(0, 1, 2, 3))
         Estadisticos(False)
         NormalizaMensual(1)
+        Renombra(Principal.TreeView1.SelectedNode, "Norm. Ln")
         Tipifica("6", True, "95")
-        Calibra("RB_AR2", principal:=1)
-        Assert.Empty(Valida("10", "10"))
+
+        ' Lane: de las tres sin asignar, las dos primeras seleccionadas pasan juntas a S1 y vuelven
+        ' juntas; S4 es otra principal, sin secundarias.
+        Pantalla(Of ResultTipificacion)().BT_Next.PerformClick()
+        Dim ca = Pantalla(Of Calibracion)()
+        ClicRaton(ca.RB_AR2)
+        ca.CB_Espacial.Checked = True
+        ca.CLB_Principales.SetItemChecked(0, True)
+        ca.CLB_Principales.SelectedIndex = 0
+        ca.CB_principales.SelectedIndex = 0
+        Dim mueve = Sub(lista As ListBox, boton As Button)
+                        lista.ClearSelected()
+                        lista.SetSelected(0, True)
+                        lista.SetSelected(1, True)
+                        boton.PerformClick()
+                    End Sub
+        mueve(ca.LB_Sin, ca.Button1)
+        Assert.Equal({"S2", "S3"}, ca.LB_Con.Items.Cast(Of String))
+        Assert.Equal({"S4"}, ca.LB_Sin.Items.Cast(Of String))
+        mueve(ca.LB_Con, ca.Button2)
+        Assert.Equal({"S2", "S3", "S4"}, ca.LB_Sin.Items.Cast(Of String))
+        Assert.Empty(ca.LB_Con.Items)
+        mueve(ca.LB_Sin, ca.Button1)
+        ca.CLB_Principales.SetItemChecked(3, True)
+        ca.CLB_Principales.SelectedIndex = 3
+        Assert.Empty(ConDialogos(Sub() ca.BT_Next.PerformClick()))
+
+        ' AR(2): en la celda "mes -1" de una principal se escribe; en la de una secundaria no.
+        Pantalla(Of ResultCalibracion)().BT_Next.PerformClick()
+        Dim dg = Pantalla(Of Validacion)().DG_caudales
+        For Each fila In {0, 1, 3}
+            dg.CurrentCell = dg(2, fila)
+            Assert.Equal(fila <> 1, dg.BeginEdit(True))
+            If fila <> 1 Then dg.EditingControl.Text = "12.5"
+            dg.EndEdit()
+        Next
+        Assert.Equal(12.5, dg(2, 3).Value)
+        Assert.Empty(Valida("10", "10", crear:=False))
+        Dim datgen = Lineas(Path.Combine(carpeta, "Rama1", "Tipif1", "Datgen.dat")).ToList
+        Dim grupos = datgen.IndexOf("NÚMERO DE ESTACIONES SECUNDARIAS (E.S) POR GRUPO -ORDEN DE LAS E.S")
+        Assert.Equal({"2" & vbTab & "2" & vbTab & "3", "0"}, datgen.Skip(grupos + 1).Take(2))
+        Dim previos = datgen.IndexOf("CAUDALES PREVIOS A LOS INICIALES (mes -1. AR(2))")
+        Assert.Equal({"10", "10", "PARÁMETROS DEL MODELO ARMA"}, datgen.Skip(previos + 1).Take(3))
+        Assert.Equal("¿ANULAR LOS CAUDALES NEGATIVOS(s/n)?", datgen(datgen.Count - 2))
         Dim antes = Arbol()
         Assert.Equal(Enumerable.Range(0, 11), antes.Select(Function(l) CInt(l.Split(" "c)(0))))
+        Assert.Contains("4 Norm. Ln", antes)
 
         AbreProyecto(Path.Combine(carpeta, "Todo.msw"))
         Assert.Equal(antes, Arbol())
-        ' Cada pantalla de resultados muestra sus informes.
+        ' Cada pantalla de resultados muestra sus informes: sin umbrales, tres estadísticos.
         Dim nodo = Principal.TreeView1.Nodes(0)
         Do While nodo.Nodes.Count > 0
             nodo = nodo.Nodes(0)
@@ -297,9 +342,19 @@ Public Class PruebasCalculo
             If pantalla.Name.StartsWith("Result") Then
                 Dim combo = DirectCast(pantalla.Controls("ComboBox1"), ComboBox)
                 Assert.DoesNotContain(MASHwin2_0.My.Resources.Result_NoArchivo, Informes(combo, DirectCast(pantalla.Controls("RichTextBox1"), RichTextBox)))
+                If nodo.Level = 2 Then Assert.Equal(3, combo.Items.Count)
             End If
         Loop
         Assert.Equal(10, nodo.Level)
+        Selecciona(Principal.TreeView1.Nodes(0).Nodes(0))
+        Assert.Equal(1, Pantalla(Of OpModelacion)().DG_Umbrales.Rows.Count)
+        Selecciona(nodo.Parent.Parent.Parent)
+        ca = Pantalla(Of Calibracion)()
+        Assert.Equal({"S1", "S4"}, ca.CB_principales.Items.Cast(Of String))
+        ca.CB_principales.SelectedIndex = 0
+        Assert.Equal({"S2", "S3"}, ca.LB_Con.Items.Cast(Of String))
+        ca.CB_principales.SelectedIndex = 1
+        Assert.Empty(ca.LB_Con.Items)
     End Sub
 
 End Class

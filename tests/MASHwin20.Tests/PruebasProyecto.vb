@@ -101,30 +101,33 @@ Public Class PruebasProyecto
         Dim carpeta = CreaProyecto("Nodos")
         Dim msw = Path.Combine(carpeta, "Nodos.msw")
         ConDialogos(Sub() SeleccionaSeries(0))
+        Estadisticos(False)
         ConDialogos(Sub() SeleccionaSeries(1))
         Dim tv = Principal.TreeView1
 
-        ' Renombrar: el evento AfterLabelEdit del árbol, como al editar la etiqueta.
-        Dim renombra = Sub(nodo As TreeNode, texto As String)
-                           tv.SelectedNode = nodo
-                           GetType(TreeView).GetMethod("OnAfterLabelEdit", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-                               Invoke(tv, {New NodeLabelEditEventArgs(nodo, texto)})
-                       End Sub
-        renombra(tv.Nodes(0).Nodes(0), "Cuenca alta")
-        renombra(tv.Nodes(0), "Proyecto 'Nodos'")
-        Assert.Equal("Cuenca alta", Consulta(msw, "SELECT Nombre_Nodo FROM MW_Esquema WHERE Id_nodo='" & tv.Nodes(0).Nodes(0).Tag.ToString & "'").Rows(0)(0))
+        Renombra(tv.Nodes(0).Nodes(1), "Cuenca alta")
+        Renombra(tv.Nodes(0), "Proyecto 'Nodos'")
+        Assert.Equal("Cuenca alta", Consulta(msw, "SELECT Nombre_Nodo FROM MW_Esquema WHERE Id_nodo='" & tv.Nodes(0).Nodes(1).Tag.ToString & "'").Rows(0)(0))
         Assert.Equal("Proyecto 'Nodos'", Consulta(msw, "SELECT Nombre FROM MW_DatosGenerales WHERE Id='" & Guid.Empty.ToString & "'").Rows(0)(0))
 
-        ' Borrar el segundo: sus filas y su carpeta desaparecen; el primero queda.
-        Dim nodo2 = tv.Nodes(0).Nodes(1)
-        Dim id2 = nodo2.Tag.ToString
-        tv.SelectedNode = nodo2
-        ConDialogos(Sub() Principal.BorrarElementoToolStripMenuItem.PerformClick(), Si)
-        Assert.False(Directory.Exists(Path.Combine(carpeta, "Rama2")))
-        Assert.True(Directory.Exists(Path.Combine(carpeta, "Rama1")))
-        Assert.Equal(0, Consulta(msw, "SELECT * FROM MW_Esquema WHERE Id_nodo='" & id2 & "'").Rows.Count)
-        Assert.Equal(0, Consulta(msw, "SELECT * FROM MW_DatosGenerales WHERE Id='" & id2 & "'").Rows.Count)
+        ' Borrar sale del árbol con sus hijos. Los resultados, que comparten la carpeta de su
+        ' padre, no se la llevan; la rama se lleva sus filas y su carpeta.
+        Dim borra = Sub(nodo As TreeNode)
+                        tv.SelectedNode = nodo
+                        ConDialogos(Sub() Principal.BorrarElementoToolStripMenuItem.PerformClick(), Si)
+                    End Sub
+        borra(tv.Nodes(0).Nodes(0).Nodes(0))
+        Assert.Equal({"0 Proyecto 'Nodos'", "1 Opc. Modelación 1", "1 Cuenca alta"}, Arbol())
+        Assert.True(File.Exists(Path.Combine(carpeta, "Rama1", "caudalem.dat")))
+        Dim id1 = tv.Nodes(0).Nodes(0).Tag.ToString
+        borra(tv.Nodes(0).Nodes(0))
+        Assert.Equal({"0 Proyecto 'Nodos'", "1 Cuenca alta"}, Arbol())
+        Assert.False(Directory.Exists(Path.Combine(carpeta, "Rama1")))
+        Assert.True(Directory.Exists(Path.Combine(carpeta, "Rama2")))
+        Assert.Equal(0, Consulta(msw, "SELECT * FROM MW_DatosGenerales WHERE Id='" & id1 & "'").Rows.Count)
         Assert.Equal(1, Consulta(msw, "SELECT * FROM MW_Esquema").Rows.Count)
+        tv.SelectedNode = tv.Nodes(0).Nodes(0)
+        Assert.Equal({"S2"}, Pantalla(Of OpModelacion)().LB_Estac.Items.Cast(Of String))
 
         ' La raíz no se borra.
         tv.SelectedNode = tv.Nodes(0)
