@@ -338,7 +338,7 @@ Public Class NormalizacionMens
 
         'Datos de caudal
         Try
-            File.Copy(Path.Combine(MyControlGlobal.DiccionarioRutas(MyTreeNode.Tag), "caudalem.dat"), Path.Combine(Ruta, "caudalem.dat"))
+            File.Copy(Path.Combine(MyControlGlobal.DiccionarioRutas(MyTreeNode.Parent.Parent.Tag), "caudalem.dat"), Path.Combine(Ruta, "caudalem.dat"))
         Catch ex As Exception
         End Try
 

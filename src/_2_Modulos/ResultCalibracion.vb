@@ -1,7 +1,7 @@
 Namespace _2_Modulos
 ''' <summary>
 ''' Informes de la calibración (paso 04; archivos "mn" en mensual, "an" en anual). El botón
-''' siguiente crea la validación en la misma carpeta.
+''' siguiente crea la validación en una subcarpeta nueva.
 ''' </summary>
 Public Class ResultCalibracion
 
@@ -73,14 +73,13 @@ Public Class ResultCalibracion
     End Sub
 
     ''' <summary>
-    ''' Crea la validación (nivel 9, misma carpeta). Opc_Indice: 0 mensual, 1 anual.
+    ''' Crea la validación (nivel 9) en la subcarpeta "Valid" más el primer número libre; Validacion
+    ''' lee sus datos de las carpetas de sus antecesores. Opc_Indice: 0 mensual, 1 anual.
     ''' </summary>
     Private Sub BT_Next_Click(sender As Object, e As EventArgs) Handles BT_Next.Click
         Dim padre As TreeNode = Form1.TreeView1.SelectedNode
-        Dim id As Guid = Guid.NewGuid
         Dim nombre As String = String.Format("Validación {0}", padre.Nodes.Count + 1)
-        If Not GuardaNodo(MyControlGlobal, padre, id, 9, If(Escala = "mensual", 0, 1), "", nombre) Then Exit Sub
-        AñadePantalla(MyControlGlobal, padre, CreaValidacion(), id, MyControlGlobal.DiccionarioRutas(padre.Tag), nombre, 9)
+        AñadePasoEnCarpeta(MyControlGlobal, padre, CreaValidacion(), 9, If(Escala = "mensual", 0, 1), "Valid", nombre)
     End Sub
 
     ''' <summary>
@@ -90,7 +89,7 @@ Public Class ResultCalibracion
         Dim padre As TreeNode = Form1.TreeView1.SelectedNode
         For Each fila As DataRow In NodosGuardados(MyControlGlobal, padre, 9)
             Dim valid As Validacion = CreaValidacion()
-            AñadePantalla(MyControlGlobal, padre, valid, Guid.Parse(CStr(fila("Id_nodo"))), MyControlGlobal.DiccionarioRutas(padre.Tag), CStr(fila("Nombre_Nodo")), 9)
+            AñadePantalla(MyControlGlobal, padre, valid, Guid.Parse(CStr(fila("Id_nodo"))), RutaGuardada(MyControlGlobal, padre, fila), CStr(fila("Nombre_Nodo")), 9)
             valid.InfoDesdeBd()
         Next
     End Sub

@@ -3,7 +3,7 @@ Imports System.IO
 Namespace _2_Modulos
 ''' <summary>
 ''' Informes del paso 01 (análisis estadístico de las series históricas) de su escala. El botón
-''' siguiente crea la normalización de la misma escala, en la misma carpeta.
+''' siguiente crea la normalización de la misma escala, en una subcarpeta nueva.
 ''' </summary>
 Public Class ResultEstadisticos
 
@@ -68,15 +68,14 @@ Public Class ResultEstadisticos
     End Sub
 
     ''' <summary>
-    ''' Crea la normalización (nivel 3, misma carpeta). Opc_Indice: 0 mensual, 1 anual.
+    ''' Crea la normalización (nivel 3) en la subcarpeta "Norm" más el primer número libre; la
+    ''' pantalla copia allí la serie de la opción de modelación. Opc_Indice: 0 mensual, 1 anual.
     ''' </summary>
     Private Sub BT_Next_Click(sender As Object, e As EventArgs) Handles BT_Next.Click
         Dim padre As TreeNode = Form1.TreeView1.SelectedNode
-        Dim id As Guid = Guid.NewGuid
         Dim indice As Integer = If(Escala = "mensual", 0, 1)
         Dim nombre As String = String.Format("Normalización {0}", padre.Nodes.Count + 1)
-        If Not GuardaNodo(MyControlGlobal, padre, id, 3, indice, "", nombre) Then Exit Sub
-        AñadePantalla(MyControlGlobal, padre, CreaNormalizacion(indice), id, MyControlGlobal.DiccionarioRutas(padre.Tag), nombre, 3)
+        AñadePasoEnCarpeta(MyControlGlobal, padre, CreaNormalizacion(indice), 3, indice, "Norm", nombre)
     End Sub
 
     ''' <summary>
@@ -86,7 +85,7 @@ Public Class ResultEstadisticos
         Dim padre As TreeNode = Form1.TreeView1.SelectedNode
         For Each fila As DataRow In NodosGuardados(MyControlGlobal, padre, 3)
             Dim pantalla As UserControl = CreaNormalizacion(Convert.ToInt32(fila("Opc_Indice")))
-            AñadePantalla(MyControlGlobal, padre, pantalla, Guid.Parse(CStr(fila("Id_nodo"))), MyControlGlobal.DiccionarioRutas(padre.Tag), CStr(fila("Nombre_Nodo")), 3)
+            AñadePantalla(MyControlGlobal, padre, pantalla, Guid.Parse(CStr(fila("Id_nodo"))), RutaGuardada(MyControlGlobal, padre, fila), CStr(fila("Nombre_Nodo")), 3)
             If TypeOf pantalla Is NormalizacionAnual Then
                 DirectCast(pantalla, NormalizacionAnual).InfoDesdeBd()
             Else
@@ -173,6 +172,43 @@ Friend Module ResultComun
             End If
         Next
         Return filas
+    End Function
+
+    ''' <summary>
+    ''' Primera subcarpeta libre de la carpeta dada: el prefijo más el primer número sin carpeta.
+    ''' </summary>
+    Friend Function CarpetaLibre(ruta As String, prefijo As String) As String
+        Dim n As Integer = 1
+        Do While Directory.Exists(Path.Combine(ruta, prefijo & n))
+            n += 1
+        Loop
+        Return prefijo & n
+    End Function
+
+    ''' <summary>
+    ''' Guarda y coloca el paso hijo en una subcarpeta nueva de la carpeta del padre (CarpetaLibre),
+    ''' para que los pasos hermanos no se pisen los archivos. El nombre de la subcarpeta queda en
+    ''' Opc_Cadena para rehacer la ruta al abrir el proyecto. Devuelve la ruta de la subcarpeta, o
+    ''' Nothing si no se pudo guardar el nodo.
+    ''' </summary>
+    Friend Function AñadePasoEnCarpeta(cg As ControlGlobal, padre As TreeNode, pantalla As UserControl, nivel As Integer,
+                                       indice As Integer, prefijo As String, nombre As String) As String
+        Dim ruta As String = cg.DiccionarioRutas(padre.Tag)
+        Dim carpeta As String = CarpetaLibre(ruta, prefijo)
+        Dim id As Guid = Guid.NewGuid
+        If Not GuardaNodo(cg, padre, id, nivel, indice, carpeta, nombre) Then Return Nothing
+        ruta = Path.Combine(ruta, carpeta)
+        Directory.CreateDirectory(ruta)
+        AñadePantalla(cg, padre, pantalla, id, ruta, nombre, nivel)
+        Return ruta
+    End Function
+
+    ''' <summary>
+    ''' Carpeta de un paso guardado: la subcarpeta de su Opc_Cadena dentro de la del padre. Vacía
+    ''' (proyectos anteriores) deja la carpeta del padre.
+    ''' </summary>
+    Friend Function RutaGuardada(cg As ControlGlobal, padre As TreeNode, fila As DataRow) As String
+        Return Path.Combine(cg.DiccionarioRutas(padre.Tag), fila("Opc_Cadena").ToString)
     End Function
 
     ''' <summary>

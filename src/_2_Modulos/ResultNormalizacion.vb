@@ -1,5 +1,3 @@
-Imports System.IO
-
 Namespace _2_Modulos
 ''' <summary>
 ''' Informes de la normalización (pasos 2M y 2A). El botón siguiente crea una tipificación en una
@@ -63,18 +61,8 @@ Public Class ResultNormalizacion
     ''' </summary>
     Private Sub BT_Next_Click(sender As Object, e As EventArgs) Handles BT_Next.Click
         Dim padre As TreeNode = Form1.TreeView1.SelectedNode
-        Dim ruta As String = MyControlGlobal.DiccionarioRutas(padre.Tag)
-        Dim n As Integer = 1
-        Do While Directory.Exists(Path.Combine(ruta, "Tipif" & n))
-            n += 1
-        Loop
-        Dim carpeta As String = "Tipif" & n
-
-        Dim id As Guid = Guid.NewGuid
         Dim nombre As String = String.Format("Tipificación {0}", padre.Nodes.Count + 1)
-        If Not GuardaNodo(MyControlGlobal, padre, id, 5, If(Escala = "mensual", 0, 1), carpeta, nombre) Then Exit Sub
-        Directory.CreateDirectory(Path.Combine(ruta, carpeta))
-        AñadePantalla(MyControlGlobal, padre, CreaTipificacion(), id, Path.Combine(ruta, carpeta), nombre, 5)
+        AñadePasoEnCarpeta(MyControlGlobal, padre, CreaTipificacion(), 5, If(Escala = "mensual", 0, 1), "Tipif", nombre)
     End Sub
 
     ''' <summary>
@@ -84,9 +72,7 @@ Public Class ResultNormalizacion
         Dim padre As TreeNode = Form1.TreeView1.SelectedNode
         For Each fila As DataRow In NodosGuardados(MyControlGlobal, padre, 5)
             Dim tipif As Tipificacion = CreaTipificacion()
-            ' Opc_Cadena vacía (proyectos anteriores) deja la carpeta de este control
-            Dim ruta As String = Path.Combine(MyControlGlobal.DiccionarioRutas(padre.Tag), fila("Opc_Cadena").ToString)
-            AñadePantalla(MyControlGlobal, padre, tipif, Guid.Parse(CStr(fila("Id_nodo"))), ruta, CStr(fila("Nombre_Nodo")), 5)
+            AñadePantalla(MyControlGlobal, padre, tipif, Guid.Parse(CStr(fila("Id_nodo"))), RutaGuardada(MyControlGlobal, padre, fila), CStr(fila("Nombre_Nodo")), 5)
             tipif.InfoDesdeBd()
         Next
     End Sub

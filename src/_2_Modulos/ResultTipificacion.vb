@@ -1,7 +1,7 @@
 Namespace _2_Modulos
 ''' <summary>
-''' Informes de la tipificación (pasos 3M y 3A). El botón siguiente crea la calibración en la misma
-''' carpeta, donde el paso 04 lee las series tipificadas.
+''' Informes de la tipificación (pasos 3M y 3A). El botón siguiente crea la calibración en una
+''' subcarpeta nueva, con una copia de las series tipificadas que lee el paso 04.
 ''' </summary>
 Public Class ResultTipificacion
 
@@ -62,14 +62,16 @@ Public Class ResultTipificacion
     End Sub
 
     ''' <summary>
-    ''' Crea la calibración (nivel 7, misma carpeta). Opc_Indice: 0 mensual, 1 anual.
+    ''' Crea la calibración (nivel 7) en la subcarpeta "Calib" más el primer número libre y copia allí
+    ''' la serie tipificada. Opc_Indice: 0 mensual, 1 anual.
     ''' </summary>
     Private Sub BT_Next_Click(sender As Object, e As EventArgs) Handles BT_Next.Click
         Dim padre As TreeNode = Form1.TreeView1.SelectedNode
-        Dim id As Guid = Guid.NewGuid
         Dim nombre As String = String.Format("Calibración {0}", padre.Nodes.Count + 1)
-        If Not GuardaNodo(MyControlGlobal, padre, id, 7, If(Escala = "mensual", 0, 1), "", nombre) Then Exit Sub
-        AñadePantalla(MyControlGlobal, padre, CreaCalibracion(), id, MyControlGlobal.DiccionarioRutas(padre.Tag), nombre, 7)
+        Dim carpeta As String = AñadePasoEnCarpeta(MyControlGlobal, padre, CreaCalibracion(), 7, If(Escala = "mensual", 0, 1), "Calib", nombre)
+        If carpeta Is Nothing Then Exit Sub
+        Dim serie As String = If(Escala = "mensual", "QTIP-MN.$$$", "QTIP-AN.$$$")
+        IO.File.Copy(IO.Path.Combine(_ruta, serie), IO.Path.Combine(carpeta, serie), True)
     End Sub
 
     ''' <summary>
@@ -79,7 +81,7 @@ Public Class ResultTipificacion
         Dim padre As TreeNode = Form1.TreeView1.SelectedNode
         For Each fila As DataRow In NodosGuardados(MyControlGlobal, padre, 7)
             Dim calib As Calibracion = CreaCalibracion()
-            AñadePantalla(MyControlGlobal, padre, calib, Guid.Parse(CStr(fila("Id_nodo"))), MyControlGlobal.DiccionarioRutas(padre.Tag), CStr(fila("Nombre_Nodo")), 7)
+            AñadePantalla(MyControlGlobal, padre, calib, Guid.Parse(CStr(fila("Id_nodo"))), RutaGuardada(MyControlGlobal, padre, fila), CStr(fila("Nombre_Nodo")), 7)
             calib.InfoDesdeBd()
         Next
     End Sub

@@ -356,10 +356,9 @@ Public Class SeleccionSeries
         Next
 
         'Crear la nueva ruta en el disco duro para esta serie
-        Dim newFolderName As String = "Rama" & CStr(Form1.TreeView1.Nodes.Item(0).Nodes.Count + 1)
-        ' The folder is named from the root node's child count plus one, e.g. "Rama3" when the
-        ' root has two children. An existing folder of that name is reused, and its caudalem.dat
-        ' is overwritten.
+        ' The folder is the first free "RamaN" of the project folder, so a new branch never takes
+        ' the folder of a surviving one.
+        Dim newFolderName As String = CarpetaLibre(MyControlGlobal.DiccionarioRutas.Item(Guid.Empty), "Rama")
         Dim newFolderPath As String = Path.Combine(MyControlGlobal.DiccionarioRutas.Item(Guid.Empty), newFolderName)
         If IO.Directory.Exists(newFolderPath) = False Then
             IO.Directory.CreateDirectory(newFolderPath)

@@ -74,10 +74,10 @@ Public Class PruebasCalculo
 
         ' X = Ln(Q+1): la primera fila y la media de octubre de S3.
         Dim q = Numeros(Lineas(Path.Combine(rama, "caudalem.dat"))(5))
-        Dim qnor = Lineas(Path.Combine(rama, "QNOR-MN.$$$"))
+        Dim qnor = Lineas(Path.Combine(rama, "Norm1", "QNOR-MN.$$$"))
         Assert.Equal(Math.Log(q(3) + 1), Numeros(qnor(3))(3), 3)
         Dim octubres = qnor.Skip(3).Where(Function(l) l.Split(vbTab)(1) = "10").Select(Function(l) Double.Parse(l.Split(vbTab)(3), Inv))
-        Dim mdt = Lineas(Path.Combine(rama, "MDTNORMN.$$$"))
+        Dim mdt = Lineas(Path.Combine(rama, "Norm1", "MDTNORMN.$$$"))
         Assert.Equal(28, mdt.Length)
         Assert.Equal("ESTACIÓN" & vbTab & "S3", mdt(14))
         Assert.Equal(Media(octubres), Numeros(mdt(16))(0), 3)
@@ -93,7 +93,7 @@ Public Class PruebasCalculo
         Assert.Empty(NormalizaAnual(0, crear:=False))
         Dim rama2 = Path.Combine(carpeta, "Rama2")
         Dim totales = Columna(Lineas(Path.Combine(rama2, "caudalea.dat")), 5, 2).Select(Function(v) Math.Sqrt(v))
-        Dim estad = Lineas(Path.Combine(rama2, "Estadqan.res"))
+        Dim estad = Lineas(Path.Combine(rama2, "Norm1", "Estadqan.res"))
         Dim n = 2
         Assert.StartsWith("""S3""", estad(3 + n + 4 + 1))
         Assert.Equal(Media(totales), Numeros(estad(3 + n + 4 + 1))(0), 3)
@@ -108,16 +108,16 @@ Public Class PruebasCalculo
         NormalizaMensual(1)
         ' Sin número de retardos se rechaza.
         Assert.Equal({"Falta añadir el número de intervalos de correlación."}, Tipifica("", False))
-        Assert.False(File.Exists(Path.Combine(rama, "Tipif1", "QTIP-MN.$$$")))
+        Assert.False(File.Exists(Path.Combine(rama, "Norm1", "Tipif1", "QTIP-MN.$$$")))
         Assert.Empty(Tipifica("6", False, crear:=False))
         Dim rt = Pantalla(Of ResultTipificacion)()
         Assert.Equal(2, rt.ComboBox1.Items.Count)
         Assert.DoesNotContain(MASHwin2_0.My.Resources.Result_NoArchivo, Informes(rt.ComboBox1, rt.RichTextBox1))
 
         ' z = (x - media del mes) / desviación del mes, con los de MDTNORMN.$$$.
-        Dim mdt = Lineas(Path.Combine(rama, "MDTNORMN.$$$"))
-        Dim x = Numeros(Lineas(Path.Combine(rama, "QNOR-MN.$$$"))(3))
-        Dim z = Numeros(Lineas(Path.Combine(rama, "Tipif1", "QTIP-MN.$$$"))(3))
+        Dim mdt = Lineas(Path.Combine(rama, "Norm1", "MDTNORMN.$$$"))
+        Dim x = Numeros(Lineas(Path.Combine(rama, "Norm1", "QNOR-MN.$$$"))(3))
+        Dim z = Numeros(Lineas(Path.Combine(rama, "Norm1", "Tipif1", "QTIP-MN.$$$"))(3))
         Assert.Equal((x(3) - Numeros(mdt(16))(0)) / Numeros(mdt(16))(1), z(3), 2)
 
         ' Con Fourier al 100 % el ajuste reproduce las medias y desviaciones mensuales.
@@ -127,7 +127,7 @@ Public Class PruebasCalculo
         Assert.True(rt.Fourier)
         Assert.Equal(4, rt.ComboBox1.Items.Count)
         Assert.DoesNotContain(MASHwin2_0.My.Resources.Result_NoArchivo, Informes(rt.ComboBox1, rt.RichTextBox1))
-        Dim fou = Lineas(Path.Combine(rama, "Tipif2", "MDYDTFOU.$$$"))
+        Dim fou = Lineas(Path.Combine(rama, "Norm1", "Tipif2", "MDYDTFOU.$$$"))
         For i = 0 To 1
             For m = 0 To 11
                 Assert.Equal(Numeros(mdt(14 * i + 2 + m))(0), Numeros(fou(14 * i + 3 + m))(0), 3)
@@ -141,27 +141,40 @@ Public Class PruebasCalculo
         NormalizaAnual(1)
         Assert.Empty(Tipifica("3", False))
         Dim rama2 = Path.Combine(carpeta, "Rama2")
-        Dim fila = Numeros(Lineas(Path.Combine(rama2, "MDTNORAN.$$$")).First(Function(l) l.StartsWith("""S1""")))
-        Dim xa = Numeros(Lineas(Path.Combine(rama2, "QNOR-AN.$$$"))(3))
-        Dim za = Numeros(Lineas(Path.Combine(rama2, "Tipif1", "QTIP-AN.$$$"))(3))
+        Dim fila = Numeros(Lineas(Path.Combine(rama2, "Norm1", "MDTNORAN.$$$")).First(Function(l) l.StartsWith("""S1""")))
+        Dim xa = Numeros(Lineas(Path.Combine(rama2, "Norm1", "QNOR-AN.$$$"))(3))
+        Dim za = Numeros(Lineas(Path.Combine(rama2, "Norm1", "Tipif1", "QTIP-AN.$$$"))(3))
         Assert.Equal((xa(1) - fila(0)) / fila(1), za(1), 2)
         Assert.Equal(2, Pantalla(Of ResultTipificacion)().ComboBox1.Items.Count)
     End Sub
 
     <Fact>
-    Public Sub CalibracionARyARMAyLane()
+    Public Sub CalibracionARyARMAyLaneConPasosHermanos()
+        ' Dos normalizaciones hermanas con funciones distintas, cada una en su carpeta y con su
+        ' tipificación.
         Dim carpeta = ProyectoConSeries("Cal", 6, 1)
-        Dim tipif = Path.Combine(carpeta, "Rama1", "Tipif1")
+        Dim rama = Path.Combine(carpeta, "Rama1")
         Estadisticos(False)
+        Dim estad = Principal.TreeView1.SelectedNode
+        NormalizaMensual(0)
+        Tipifica("6", False)
+        Selecciona(estad)
         NormalizaMensual(1)
         Tipifica("6", False)
+        Dim caudal = Numeros(Lineas(Path.Combine(rama, "caudalem.dat"))(5))
+        Assert.Equal(Math.Sqrt(caudal(2)), Numeros(Lineas(Path.Combine(rama, "Norm1", "QNOR-MN.$$$"))(3))(2), 3)
+        Assert.Equal(Math.Log(caudal(2) + 1), Numeros(Lineas(Path.Combine(rama, "Norm2", "QNOR-MN.$$$"))(3))(2), 3)
+        For Each norm In {"Norm1", "Norm2"}
+            Assert.Equal(File.ReadAllText(Path.Combine(rama, norm, "QNOR-MN.$$$")), File.ReadAllText(Path.Combine(rama, norm, "Tipif1", "QNOR-MN.$$$")))
+        Next
+        Dim tipif = Path.Combine(rama, "Norm2", "Tipif1")
         Dim zs = Columna(Lineas(Path.Combine(tipif, "QTIP-MN.$$$")), 3, 2)
         Dim m0 = Momento(zs, zs, 0), m1 = Momento(zs, zs, 1), m2 = Momento(zs, zs, 2)
 
         ' AR(1): A1 = M1 / M0.
         Assert.Empty(Calibra("RB_AR"))
         Assert.Equal("8 Resultados Calib. 1", Arbol().Last)
-        Dim arma = Lineas(Path.Combine(tipif, "Arma-mn.$$$"))
+        Dim arma = Lineas(Path.Combine(tipif, "Calib1", "Arma-mn.$$$"))
         Assert.Equal(m1 / m0, Matriz(arma, "MATRIZ A1", 1)(0)(0), 3)
         Dim rc = Pantalla(Of ResultCalibracion)()
         Assert.DoesNotContain(MASHwin2_0.My.Resources.Result_NoArchivo, Informes(rc.ComboBox1, rc.RichTextBox1))
@@ -169,7 +182,7 @@ Public Class PruebasCalculo
         ' AR(2): Yule-Walker.
         Selecciona(Principal.TreeView1.SelectedNode.Parent.Parent)
         Calibra("RB_AR2")
-        arma = Lineas(Path.Combine(tipif, "Arma-mn.$$$"))
+        arma = Lineas(Path.Combine(tipif, "Calib2", "Arma-mn.$$$"))
         Dim det = m0 * m0 - m1 * m1
         Assert.Equal((m1 * m0 - m2 * m1) / det, Matriz(arma, "MATRIZ A1", 1)(0)(0), 3)
         Assert.Equal((m2 * m0 - m1 * m1) / det, Matriz(arma, "MATRIZ A2", 1)(0)(0), 3)
@@ -177,11 +190,24 @@ Public Class PruebasCalculo
         ' ARMA(1,1): phi = r2/r1 (o r1 cuando no admite un modelo invertible, con aviso).
         Selecciona(Principal.TreeView1.SelectedNode.Parent.Parent)
         Calibra("RB_ARMA")
-        arma = Lineas(Path.Combine(tipif, "Arma-mn.$$$"))
+        arma = Lineas(Path.Combine(tipif, "Calib3", "Arma-mn.$$$"))
         Dim r1 = Autocorrelacion(zs, 1), r2 = Autocorrelacion(zs, 2)
-        Dim aviso = Lineas(Path.Combine(tipif, "Resqmcal.res")).Any(Function(l) l.StartsWith("AVISO: r1 y r2"))
+        Dim aviso = Lineas(Path.Combine(tipif, "Calib3", "Resqmcal.res")).Any(Function(l) l.StartsWith("AVISO: r1 y r2"))
         Assert.Equal(If(aviso, r1, r2 / r1), Matriz(arma, "MATRIZ A1", 1)(0)(0), 3)
         Assert.Contains("MATRIZ THETA", arma)
+
+        ' La primera calibración conserva su modelo, y sus dos validaciones, con distinto número de
+        ' series, sus resultados; la primera lee sus parámetros.
+        rc.ComboBox1.SelectedIndex = -1
+        Assert.DoesNotContain("MATRIZ THETA", Informes(rc.ComboBox1, rc.RichTextBox1)(0))
+        Dim calib1 = Principal.TreeView1.SelectedNode.Parent.Parent.Nodes(0).Nodes(0)
+        For Each series In {"3", "5"}
+            Selecciona(calib1)
+            Assert.Empty(Valida(series, "5"))
+        Next
+        Dim valid = Path.Combine(tipif, "Calib1", "Valid")
+        Assert.Equal({"3", "5"}, {1, 2}.Select(Function(v) Lineas(Path.Combine(valid & v, "Qmsnttab.res")).Last.Split(vbTab)(0)))
+        Assert.Contains(String.Join(vbLf, Lineas(Path.Combine(tipif, "Calib1", "Arma-mn.$$$"))), String.Join(vbLf, Lineas(Path.Combine(valid & 1, "Datgen.dat"))))
 
         ' Lane: secundarias sin asignar se rechazan; A = S_yp / S_pp.
         ConDialogos(Sub() SeleccionaSeries(0, 1, 2))
@@ -192,10 +218,10 @@ Public Class PruebasCalculo
         Dim ca = Pantalla(Of Calibracion)()
         AsignaSecundarias(ca)
         Assert.Empty(ConDialogos(Sub() ca.BT_Next.PerformClick()))
-        Dim tipif2 = Path.Combine(carpeta, "Rama2", "Tipif1")
+        Dim tipif2 = Path.Combine(carpeta, "Rama2", "Norm1", "Tipif1")
         Dim q = Lineas(Path.Combine(tipif2, "QTIP-MN.$$$"))
         Dim p = Columna(q, 3, 2), y = Columna(q, 3, 4)
-        Dim lane = Lineas(Path.Combine(tipif2, "Dsgespmn.res"))
+        Dim lane = Lineas(Path.Combine(tipif2, "Calib1", "Dsgespmn.res"))
         Assert.Equal(Momento(y, p, 0) / Momento(p, p, 0), Matriz(lane, "MATRIZ A", 2)(1)(0), 3)
         rc = Pantalla(Of ResultCalibracion)()
         Assert.Equal(4, rc.ComboBox1.Items.Count)
@@ -212,8 +238,8 @@ Public Class PruebasCalculo
         Calibra("RB_AR")
         Assert.Equal({"Introduzca un nº de series sintéticas."}, Valida("", "20"))
         Assert.Empty(Valida("40", "20", crear:=False))
-        Dim tipif = Path.Combine(carpeta, "Rama1", "Tipif1")
-        CompruebaValidacion(tipif, 10, Path.Combine(carpeta, "Rama1", "Estqmhis.res"), "Medqmsnt.res", "S2")
+        Dim valid = Path.Combine(carpeta, "Rama1", "Norm1", "Tipif1", "Calib1", "Valid1")
+        CompruebaValidacion(valid, 10, Path.Combine(carpeta, "Rama1", "Estqmhis.res"), "Medqmsnt.res", "S2")
 
         ' "Generar archivo para Simrisk" abre DatosGen.dat con el sustituto del Bloc de notas.
         Dim notas = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs", "notepad"))
@@ -223,7 +249,7 @@ Public Class PruebasCalculo
         For intento = 1 To 50
             visor = Directory.GetDirectories("/proc").Where(Function(d) Path.GetFileName(d).All(AddressOf Char.IsDigit)).FirstOrDefault(
                 Function(d) File.Exists(Path.Combine(d, "cmdline")) AndAlso File.ReadAllText(Path.Combine(d, "cmdline")).StartsWith("xmessage" & vbNullChar) AndAlso
-                            File.ReadAllText(Path.Combine(d, "cmdline")).Contains(Path.Combine(tipif, "DatosGen.dat")))
+                            File.ReadAllText(Path.Combine(d, "cmdline")).Contains(Path.Combine(valid, "DatosGen.dat")))
             If visor IsNot Nothing Then Exit For
             Threading.Thread.Sleep(100)
         Next
@@ -237,7 +263,7 @@ Public Class PruebasCalculo
         Tipifica("6", False)
         Calibra("RB_AR", principal:=0)
         Assert.Empty(Valida("40", "20"))
-        CompruebaValidacion(Path.Combine(carpeta, "Rama2", "Tipif1"), 12, Path.Combine(carpeta, "Rama2", "Estqmhis.res"), "Medqmses.res", "S3")
+        CompruebaValidacion(Path.Combine(carpeta, "Rama2", "Norm1", "Tipif1", "Calib1", "Valid1"), 12, Path.Combine(carpeta, "Rama2", "Estqmhis.res"), "Medqmses.res", "S3")
 
         ' Anual, sin y con Lane.
         ConDialogos(Sub() SeleccionaSeries(0, 1))
@@ -246,14 +272,14 @@ Public Class PruebasCalculo
         Tipifica("3", False)
         Calibra("RB_AR")
         Assert.Empty(Valida("40", "20"))
-        CompruebaValidacion(Path.Combine(carpeta, "Rama3", "Tipif1"), 7, Path.Combine(carpeta, "Rama3", "Estqahis.res"), "Estqasin.res", "S2")
+        CompruebaValidacion(Path.Combine(carpeta, "Rama3", "Norm1", "Tipif1", "Calib1", "Valid1"), 7, Path.Combine(carpeta, "Rama3", "Estqahis.res"), "Estqasin.res", "S2")
         ConDialogos(Sub() SeleccionaSeries(0, 1, 2))
         Estadisticos(True)
         NormalizaAnual(1)
         Tipifica("3", False)
         Calibra("RB_AR", principal:=2)
         Assert.Empty(Valida("40", "20"))
-        CompruebaValidacion(Path.Combine(carpeta, "Rama4", "Tipif1"), 7, Path.Combine(carpeta, "Rama4", "Estqahis.res"), "Estqases.res", "S1")
+        CompruebaValidacion(Path.Combine(carpeta, "Rama4", "Norm1", "Tipif1", "Calib1", "Valid1"), 7, Path.Combine(carpeta, "Rama4", "Estqahis.res"), "Estqases.res", "S1")
     End Sub
 
     ''' <summary>
@@ -321,7 +347,7 @@ Public Class PruebasCalculo
         Next
         Assert.Equal(12.5, dg(2, 3).Value)
         Assert.Empty(Valida("10", "10", crear:=False))
-        Dim datgen = Lineas(Path.Combine(carpeta, "Rama1", "Tipif1", "Datgen.dat")).ToList
+        Dim datgen = Lineas(Path.Combine(carpeta, "Rama1", "Norm1", "Tipif1", "Calib1", "Valid1", "Datgen.dat")).ToList
         Dim grupos = datgen.IndexOf("NÚMERO DE ESTACIONES SECUNDARIAS (E.S) POR GRUPO -ORDEN DE LAS E.S")
         Assert.Equal({"2" & vbTab & "2" & vbTab & "3", "0"}, datgen.Skip(grupos + 1).Take(2))
         Dim previos = datgen.IndexOf("CAUDALES PREVIOS A LOS INICIALES (mes -1. AR(2))")

@@ -129,12 +129,18 @@ Public Class PruebasProyecto
         tv.SelectedNode = tv.Nodes(0).Nodes(0)
         Assert.Equal({"S2"}, Pantalla(Of OpModelacion)().LB_Estac.Items.Cast(Of String))
 
+        ' Una rama nueva toma la primera carpeta libre, no la de la que queda.
+        Dim caudalem2 = File.ReadAllText(Path.Combine(carpeta, "Rama2", "caudalem.dat"))
+        ConDialogos(Sub() SeleccionaSeries(2))
+        Assert.Equal(caudalem2, File.ReadAllText(Path.Combine(carpeta, "Rama2", "caudalem.dat")))
+        Assert.Contains("""S3""", File.ReadAllText(Path.Combine(carpeta, "Rama1", "caudalem.dat")))
+
         ' La raíz no se borra.
         tv.SelectedNode = tv.Nodes(0)
         Assert.Equal({"No se puede eliminar este nodo."}, ConDialogos(Sub() Principal.BorrarElementoToolStripMenuItem.PerformClick()))
 
         AbreProyecto(msw)
-        Assert.Equal({"0 Proyecto 'Nodos'", "1 Cuenca alta"}, Arbol())
+        Assert.Equal({"0 Proyecto 'Nodos'", "1 Cuenca alta", "1 Opc. Modelación 2"}, Arbol())
     End Sub
 
     <Fact>
