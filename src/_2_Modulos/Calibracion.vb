@@ -128,7 +128,7 @@ Public Class Calibracion
         Next row
 
     End Sub
-    Private Sub EscrituraDglanes()
+    Private Function EscrituraDglanes() As Boolean
         Dim nd As TreeNode = Form1.TreeView1.SelectedNode
         Dim ruta As String = MyControlGlobal.DiccionarioRutas.Item(nd.Tag)
         If Not Directory.Exists(ruta) Then
@@ -196,10 +196,11 @@ Public Class Calibracion
                 archivoDat.Close()
 
             End Using
+            Return True
         Catch ex As Exception
-
+            Return False
         End Try
-    End Sub
+    End Function
 
 
     Private Sub Calibracion_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -291,12 +292,13 @@ Public Class Calibracion
                     End Try
 
                     CB_principales.Items.RemoveAt(i)
+                    ' The unchecked principal itself becomes available again as a secondary. A
+                    ' station that is only selected keeps its place, even as an assigned secondary.
+                    _vectNamesMod(CLB_Principales.SelectedIndex) = CLB_Principales.SelectedItem
                     Exit For
                 End If
 
             Next i
-            ' The unchecked station itself becomes available again as a secondary.
-            _vectNamesMod(CLB_Principales.SelectedIndex) = CLB_Principales.SelectedItem
         End If
 
         CB_principales.Items.Clear()
@@ -439,8 +441,9 @@ sigiter:
                 Exit Sub
             Else
                 ' Besides writing Dglanes.dat, this sets _auxstrin, which the database record at
-                ' 814 depends on.
-                EscrituraDglanes()
+                ' 814 depends on. If the file cannot be written the click ends here, as with the
+                ' other input files.
+                If Not EscrituraDglanes() Then Exit Sub
             End If
         End If
 

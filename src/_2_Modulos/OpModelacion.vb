@@ -120,6 +120,7 @@ Public Class OpModelacion
                 Fichero.Close()
             End Using
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
             Exit Sub
         End Try
 
@@ -131,6 +132,7 @@ Public Class OpModelacion
 
             End Using
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
             Exit Sub
         End Try
 
@@ -141,11 +143,16 @@ Public Class OpModelacion
             ' The engine works in its current directory, so the output folder is made current for
             ' the run and the previous one is restored afterwards.
             IO.Directory.SetCurrentDirectory(RutaSalida)
-            ' Waits at most 30000 ms. If that time runs out, Shell returns while the engine may
-            ' still be running.
-            Shell(Chr(34) & Application.StartupPath & "\mash.exe" & Chr(34), AppWinStyle.Hide, True, 30000)
+            ' Waits at most 30000 ms. If that time runs out, Shell returns the id of the engine,
+            ' which may still be running, and the click ends without a result.
+            Dim IdMash As Integer = Shell(Chr(34) & Application.StartupPath & "\mash.exe" & Chr(34), AppWinStyle.Hide, True, 30000)
             IO.Directory.SetCurrentDirectory(PathActual)
+            If IdMash <> 0 Then
+                MsgBox("El programa de cálculo MASH.EXE no ha terminado en 30 segundos.")
+                Exit Sub
+            End If
         Catch err As Exception
+            IO.Directory.SetCurrentDirectory(PathActual)
             MsgBox("Fallo en el programa de cálculo MASH.EXE..." & vbCrLf & err.ToString)
             Exit Sub
         End Try
@@ -217,6 +224,7 @@ Public Class OpModelacion
                     Fichero.Close()
                 End Using
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Critical)
                 Exit Sub
             End Try
         End If

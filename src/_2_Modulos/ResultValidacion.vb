@@ -45,7 +45,7 @@ Public Class ResultValidacion
         _rutaResultados = MyControlGlobal.DiccionarioRutas(node.Tag)
 
 
-        ' Escala must be "mensual", "anual" or "Desag". With any other value the list stays empty
+        ' Escala must be "mensual", "anual" or "desag". With any other value the list stays empty
         ' and the SelectedIndex = 0 at the end throws ArgumentOutOfRangeException.
         Select Case Escala
             Case "mensual"
@@ -98,7 +98,7 @@ Public Class ResultValidacion
                     ComboBox1.Items.Add("Matrices medias de correlación cruzada de las series anuales")
                     ComboBox1.Items.Add("Cantidad de caudales sintéticos negativos anulados")
                 End If
-            Case "Desag"
+            Case "desag"
                 LB_Titulo.Text = String.Format("Resultados de la validación - Modelación por desagregación temporal")
                 ComboBox1.Items.Add("Series mensuales generadas por desagregación temporal")
                 ComboBox1.Items.Add("Estadísticos de todas las series mensuales sintéticas")
@@ -317,7 +317,7 @@ Public Class ResultValidacion
                     End Select
                 End If
 
-            Case "Desag"
+            Case "desag"
                 Select Case ComboBox1.SelectedIndex
                     Case 0
                         sRuta = _vectArchivos(35)

@@ -112,7 +112,7 @@ Namespace _2_Modulos
                         ' This requires Validacion_Load to have run, so that _apotable already has
                         ' one row per station in the same VectNames order used when the values
                         ' were saved.
-                        Me._apotable.Rows(i)(1) = CStr(apoStr(i))
+                        Me._apotable.Rows(i)(1) = Double.Parse(apoStr(i), Globalization.CultureInfo.InvariantCulture)
                     Next
 
                     ' A second group exists only when at least one month/year -1 value was saved.
@@ -125,13 +125,16 @@ Namespace _2_Modulos
                             If Me._vectAuz IsNot Nothing Then
                                 For j = 0 To Me._vectAuz.Length - 1
                                     If i = (Convert.ToInt32(Me._vectAuz(j)) - 1) Then
-                                        ' The stored month/year -1 values contain only principal
-                                        ' stations, in row order. contapoAux consumes them in the
-                                        ' same row order in which BT_Next wrote them.
-                                        Me.DG_caudales.Rows(i).Cells(2).Value = CStr(apoStrAux(contapoAux))
+                                        ' With spatial disaggregation the stored month/year -1
+                                        ' values contain only principal stations, in row order.
+                                        ' contapoAux consumes them in the same row order in which
+                                        ' BT_Next wrote them.
+                                        Me.DG_caudales.Rows(i).Cells(2).Value = Double.Parse(apoStrAux(contapoAux), Globalization.CultureInfo.InvariantCulture)
                                         contapoAux = contapoAux + 1
                                     End If
                                 Next
+                            Else
+                                Me.DG_caudales.Rows(i).Cells(2).Value = Double.Parse(apoStrAux(i), Globalization.CultureInfo.InvariantCulture)
                             End If
                         Next
                     End If
@@ -193,10 +196,10 @@ Namespace _2_Modulos
         ''' <summary>
         ''' This writes Datgen.dat for the generator. The first branch is monthly scale and the
         ''' second covers every other scale. Inside each, spatial disaggregation decides between
-        ''' principal/secondary station sections and a plain station count. Any exception is
-        ''' swallowed, leaving a partial or missing file.
+        ''' principal/secondary station sections and a plain station count. It returns False when
+        ''' a file it copies from is missing or the writing fails, leaving a partial or missing file.
         ''' </summary>
-        Public Sub CreaDatGenDat(ByVal rutaArc As String)
+        Public Function CreaDatGenDat(ByVal rutaArc As String) As Boolean
             Dim aponodo As TreeNode = Form1.TreeView1.SelectedNode
             Dim rutaArcSalGarant As String = Me.MyControlGlobal.DiccionarioRutas.Item(aponodo.Parent.Tag)
             Dim rutaEstudio As String = Me.MyControlGlobal.DiccionarioRutas.Item(aponodo.Parent.Parent.Parent.Tag)
@@ -309,10 +312,10 @@ Namespace _2_Modulos
                             End Select
 
                             ' When a required statistics file is missing, Datgen.dat is closed
-                            ' with only the sections written so far and the method returns.
+                            ' with only the sections written so far and the method returns False.
                             If Not IO.File.Exists(apoCadenaEstad) Then
                                 sw.Close()
-                                Exit Sub
+                                Exit Function
                             End If
                             apoCadenaEstad = My.Computer.FileSystem.ReadAllText(apoCadenaEstad, System.Text.Encoding.Default)
                             ' TrimEnd(vbLf) followed by TrimEnd(vbCr) removes one final CRLF, so
@@ -332,7 +335,7 @@ Namespace _2_Modulos
 
                             If Not IO.File.Exists(apoCadenaEstad) Then
                                 sw.Close()
-                                Exit Sub
+                                Exit Function
                             End If
                             apoCadenaEstad = My.Computer.FileSystem.ReadAllText(apoCadenaEstad, System.Text.Encoding.Default)
                             'partimos en trozos el string
@@ -392,7 +395,7 @@ Namespace _2_Modulos
 
                             If Not IO.File.Exists(apoCadenaEstad) Then
                                 sw.Close()
-                                Exit Sub
+                                Exit Function
                             End If
                             apoCadenaEstad = My.Computer.FileSystem.ReadAllText(apoCadenaEstad, System.Text.Encoding.Default)
                             apoCadenaEstad = apoCadenaEstad.TrimEnd(vbLf)
@@ -429,7 +432,7 @@ Namespace _2_Modulos
                         End If
                         If Not IO.File.Exists(apoCadenaEstad) Then
                             sw.Close()
-                            Exit Sub
+                            Exit Function
                         End If
                         apoCadenaEstad = My.Computer.FileSystem.ReadAllText(apoCadenaEstad, System.Text.Encoding.Default)
                         apoCadenaEstad = apoCadenaEstad.TrimEnd(vbLf)
@@ -508,13 +511,13 @@ Namespace _2_Modulos
                                     apoCadenaEstad = IO.Path.Combine(rutaArcSalGarant, "Arma-mn.$$$")
                                 Case "anual"
                                     apoCadenaEstad = IO.Path.Combine(rutaArcSalGarant, "Arma-an.$$$")
-                                Case "Desag"
+                                Case "desag"
                                     apoCadenaEstad = IO.Path.Combine(rutaArcSalGarant, "Arma-an.$$$")
                             End Select
 
                             If Not IO.File.Exists(apoCadenaEstad) Then
                                 sw.Close()
-                                Exit Sub
+                                Exit Function
                             End If
                             apoCadenaEstad = My.Computer.FileSystem.ReadAllText(apoCadenaEstad, System.Text.Encoding.Default)
                             apoCadenaEstad = apoCadenaEstad.TrimEnd(vbLf)
@@ -524,13 +527,13 @@ Namespace _2_Modulos
                             Select Case Me.Escala
                                 Case "mensual"
                                     apoCadenaEstad = IO.Path.Combine(rutaArcSalGarant, "Dsgespmn.res")
-                                Case "anual"
+                                Case "anual", "desag"
                                     apoCadenaEstad = IO.Path.Combine(rutaArcSalGarant, "Dsgespan.res")
                             End Select
 
                             If Not IO.File.Exists(apoCadenaEstad) Then
                                 sw.Close()
-                                Exit Sub
+                                Exit Function
                             End If
                             apoCadenaEstad = My.Computer.FileSystem.ReadAllText(apoCadenaEstad, System.Text.Encoding.Default)
                             'partimos en trozos el string
@@ -579,13 +582,13 @@ Namespace _2_Modulos
                                     apoCadenaEstad = IO.Path.Combine(rutaArcSalGarant, "Arma-mn.$$$")
                                 Case "anual"
                                     apoCadenaEstad = IO.Path.Combine(rutaArcSalGarant, "Arma-an.$$$")
-                                Case "Desag"
+                                Case "desag"
                                     apoCadenaEstad = IO.Path.Combine(rutaArcSalGarant, "Arma-an.$$$")
                             End Select
 
                             If Not IO.File.Exists(apoCadenaEstad) Then
                                 sw.Close()
-                                Exit Sub
+                                Exit Function
                             End If
                             apoCadenaEstad = My.Computer.FileSystem.ReadAllText(apoCadenaEstad, System.Text.Encoding.Default)
                             apoCadenaEstad = apoCadenaEstad.TrimEnd(vbLf)
@@ -608,7 +611,7 @@ Namespace _2_Modulos
                         End If
                         If Not IO.File.Exists(apoCadenaEstad) Then
                             sw.Close()
-                            Exit Sub
+                            Exit Function
                         End If
                         apoCadenaEstad = My.Computer.FileSystem.ReadAllText(apoCadenaEstad, System.Text.Encoding.Default)
                         apoCadenaEstad = apoCadenaEstad.TrimEnd(vbLf)
@@ -624,9 +627,11 @@ Namespace _2_Modulos
                     '-------------------------------
                     sw.Close()
                 End Using
+                Return True
             Catch ex As Exception
+                Return False
             End Try
-        End Sub
+        End Function
 
         ''' <summary>
         ''' datsmen.dat contains only the scale and is written for the "desag" scale.
@@ -645,9 +650,10 @@ Namespace _2_Modulos
         ''' <summary>
         ''' This writes DatosGen.dat. It differs from Datgen.dat by adding the temporal
         ''' disaggregation and scale indicators and by omitting series settings and initial flows.
-        ''' It always answers "s" to zeroing negative flows, regardless of RB_Si.
+        ''' It always answers "s" to zeroing negative flows, regardless of RB_Si. Like CreaDatGenDat,
+        ''' it returns False when the file is left partial or missing.
         ''' </summary>
-        Public Sub CrearDatosGen(ByVal rutaArc As String)
+        Public Function CrearDatosGen(ByVal rutaArc As String) As Boolean
             Dim aponodo As TreeNode = Form1.TreeView1.SelectedNode
             Dim rutaArcSalGarant As String = Me.MyControlGlobal.DiccionarioRutas.Item(aponodo.Parent.Tag)
             Dim rutaEstudio As String = Me.MyControlGlobal.DiccionarioRutas.Item(aponodo.Parent.Parent.Parent.Tag)
@@ -713,7 +719,7 @@ Namespace _2_Modulos
 
                             If Not IO.File.Exists(apoCadenaEstad) Then
                                 sw.Close()
-                                Exit Sub
+                                Exit Function
                             End If
                             apoCadenaEstad = My.Computer.FileSystem.ReadAllText(apoCadenaEstad, System.Text.Encoding.Default)
                             apoCadenaEstad = apoCadenaEstad.TrimEnd(vbLf)
@@ -729,7 +735,7 @@ Namespace _2_Modulos
 
                             If Not IO.File.Exists(apoCadenaEstad) Then
                                 sw.Close()
-                                Exit Sub
+                                Exit Function
                             End If
                             apoCadenaEstad = My.Computer.FileSystem.ReadAllText(apoCadenaEstad, System.Text.Encoding.Default)
                             'partimos en trozos el string
@@ -751,7 +757,7 @@ Namespace _2_Modulos
 
                             If Not IO.File.Exists(apoCadenaEstad) Then
                                 sw.Close()
-                                Exit Sub
+                                Exit Function
                             End If
                             apoCadenaEstad = My.Computer.FileSystem.ReadAllText(apoCadenaEstad, System.Text.Encoding.Default)
                             apoCadenaEstad = apoCadenaEstad.TrimEnd(vbLf)
@@ -784,7 +790,7 @@ Namespace _2_Modulos
                         End If
                         If Not IO.File.Exists(apoCadenaEstad) Then
                             sw.Close()
-                            Exit Sub
+                            Exit Function
                         End If
                         apoCadenaEstad = My.Computer.FileSystem.ReadAllText(apoCadenaEstad, System.Text.Encoding.Default)
                         apoCadenaEstad = apoCadenaEstad.TrimEnd(vbLf)
@@ -820,13 +826,13 @@ Namespace _2_Modulos
                                     apoCadenaEstad = IO.Path.Combine(rutaArcSalGarant, "Arma-mn.$$$")
                                 Case "anual"
                                     apoCadenaEstad = IO.Path.Combine(rutaArcSalGarant, "Arma-an.$$$")
-                                Case "Desag"
+                                Case "desag"
                                     apoCadenaEstad = IO.Path.Combine(rutaArcSalGarant, "Arma-an.$$$")
                             End Select
 
                             If Not IO.File.Exists(apoCadenaEstad) Then
                                 sw.Close()
-                                Exit Sub
+                                Exit Function
                             End If
                             apoCadenaEstad = My.Computer.FileSystem.ReadAllText(apoCadenaEstad, System.Text.Encoding.Default)
                             apoCadenaEstad = apoCadenaEstad.TrimEnd(vbLf)
@@ -836,13 +842,13 @@ Namespace _2_Modulos
                             Select Case Me.Escala
                                 Case "mensual"
                                     apoCadenaEstad = IO.Path.Combine(rutaArcSalGarant, "Dsgespmn.res")
-                                Case "anual"
+                                Case "anual", "desag"
                                     apoCadenaEstad = IO.Path.Combine(rutaArcSalGarant, "Dsgespan.res")
                             End Select
 
                             If Not IO.File.Exists(apoCadenaEstad) Then
                                 sw.Close()
-                                Exit Sub
+                                Exit Function
                             End If
                             apoCadenaEstad = My.Computer.FileSystem.ReadAllText(apoCadenaEstad, System.Text.Encoding.Default)
                             'partimos en trozos el string
@@ -858,13 +864,13 @@ Namespace _2_Modulos
                                     apoCadenaEstad = IO.Path.Combine(rutaArcSalGarant, "Arma-mn.$$$")
                                 Case "anual"
                                     apoCadenaEstad = IO.Path.Combine(rutaArcSalGarant, "Arma-an.$$$")
-                                Case "Desag"
+                                Case "desag"
                                     apoCadenaEstad = IO.Path.Combine(rutaArcSalGarant, "Arma-an.$$$")
                             End Select
 
                             If Not IO.File.Exists(apoCadenaEstad) Then
                                 sw.Close()
-                                Exit Sub
+                                Exit Function
                             End If
                             apoCadenaEstad = My.Computer.FileSystem.ReadAllText(apoCadenaEstad, System.Text.Encoding.Default)
                             apoCadenaEstad = apoCadenaEstad.TrimEnd(vbLf)
@@ -886,7 +892,7 @@ Namespace _2_Modulos
                         End If
                         If Not IO.File.Exists(apoCadenaEstad) Then
                             sw.Close()
-                            Exit Sub
+                            Exit Function
                         End If
                         apoCadenaEstad = My.Computer.FileSystem.ReadAllText(apoCadenaEstad, System.Text.Encoding.Default)
                         apoCadenaEstad = apoCadenaEstad.TrimEnd(vbLf)
@@ -897,10 +903,12 @@ Namespace _2_Modulos
                     End If '--------------------------
                     sw.Close()
                 End Using
+                Return True
             Catch ex As Exception
+                Return False
             End Try
 
-        End Sub
+        End Function
 
         ''' <summary>
         ''' This writes DatosCalib.dat with the scale, ARMA model, Lane option and station names.
@@ -1147,9 +1155,8 @@ Namespace _2_Modulos
                 Exit Sub
             End If
 
-            ' The year text is converted implicitly to a number and must fall between 1000 and
-            ' 9999, that is, four digits.
-            If Me.TB_AnyoInicial.Text < 1000 Or Me.TB_AnyoInicial.Text > 9999 Then
+            ' The year text must be a number between 1000 and 9999, that is, four digits.
+            If Not IsNumeric(Me.TB_AnyoInicial.Text) OrElse Me.TB_AnyoInicial.Text < 1000 OrElse Me.TB_AnyoInicial.Text > 9999 Then
                 MsgBox("Ha introducido un  año inicial no válido.")
                 Exit Sub
             End If
@@ -1186,7 +1193,7 @@ Namespace _2_Modulos
             End Try
             Try
                 Using sw As New IO.StreamWriter(IO.Path.Combine(aponodoDirUmbrales, "Moa.dat"), False, System.Text.Encoding.Default)
-                    If Me.Escala = "Desag" Then
+                    If Me.Escala = "desag" Then
                         sw.WriteLine("s")
                     Else
                         sw.WriteLine("n")
@@ -1227,13 +1234,19 @@ Namespace _2_Modulos
             End Try
 
             'creacion datos generales datos.dat y moas.dat
-            CreaDatGenDat(IO.Path.Combine(aponodoDirUmbrales, "Datgen.dat"))
+            If Not CreaDatGenDat(IO.Path.Combine(aponodoDirUmbrales, "Datgen.dat")) Then
+                MsgBox("No se ha podido escribir el archivo Datgen.dat.")
+                Exit Sub
+            End If
             ' datsmen.dat is written only for the "desag" scale.
             If Me.Escala = "desag" Then
                 CreaDatSemDat(IO.Path.Combine(aponodoDirUmbrales, "datsmen.dat"))
             End If
 
-            CrearDatosGen(IO.Path.Combine(aponodoDirUmbrales, "DatosGen.dat"))
+            If Not CrearDatosGen(IO.Path.Combine(aponodoDirUmbrales, "DatosGen.dat")) Then
+                MsgBox("No se ha podido escribir el archivo DatosGen.dat.")
+                Exit Sub
+            End If
             CreaDatCalib(IO.Path.Combine(aponodoDirUmbrales, "DatosCalib.dat"))
             'colocamos en current path = carpeta del estudio, para donde lanzar el programa y se creen los datos del programa
             Dim directory As String = IO.Directory.GetCurrentDirectory().ToString()
@@ -1252,7 +1265,7 @@ Namespace _2_Modulos
             For j = 1 To _apotable.Columns.Count - 1
                 For i = 0 To _apotable.Rows.Count - 1
                     If Not (j = 2 And _apotable.Rows(i)(j).GetType() Is GetType(DBNull)) Then
-                        datosCaudales = datosCaudales & _apotable.Rows(i)(j) & ","
+                        datosCaudales = datosCaudales & Convert.ToString(_apotable.Rows(i)(j), Globalization.CultureInfo.InvariantCulture) & ","
                     End If
                 Next
                 ' Column 1 values are joined with commas, then ";" closes the column. A column-2

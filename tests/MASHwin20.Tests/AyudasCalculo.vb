@@ -99,7 +99,7 @@ Friend Module AyudasCalculo
         Loop
     End Sub
 
-    ''' <summary>Valida desde la calibración seleccionada, con caudal previo 10 en todas.</summary>
+    ''' <summary>Valida desde la calibración seleccionada, con caudal previo 10.5 en todas.</summary>
     Friend Function Valida(series As String, longitud As String, Optional crear As Boolean = True) As List(Of String)
         If crear Then Pantalla(Of ResultCalibracion)().BT_Next.PerformClick()
         Dim va = Pantalla(Of Validacion)()
@@ -107,7 +107,7 @@ Friend Module AyudasCalculo
             For c = 1 To va.DG_caudales.Columns.Count - 1
                 ' Al mostrarse la celda (CellFormatting) se desbloquean las que piden valor.
                 Dim mostrada = fila.Cells(c).FormattedValue
-                If Not fila.Cells(c).ReadOnly Then fila.Cells(c).Value = 10.0
+                If Not fila.Cells(c).ReadOnly Then fila.Cells(c).Value = 10.5
             Next
         Next
         va.TB_NumSeries.Text = series

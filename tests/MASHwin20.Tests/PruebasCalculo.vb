@@ -237,6 +237,16 @@ Public Class PruebasCalculo
         Tipifica("6", False)
         Calibra("RB_AR")
         Assert.Equal({"Introduzca un nº de series sintéticas."}, Valida("", "20"))
+        Dim va = Pantalla(Of Validacion)()
+        va.TB_AnyoInicial.Text = "19x0"
+        Assert.Equal({"Ha introducido un  año inicial no válido."}, Valida("40", "20", crear:=False))
+        va.TB_AnyoInicial.Text = "2000"
+        ' Sin los parámetros de la calibración no se genera ni se crea el nodo de resultados.
+        Dim arma = Path.Combine(carpeta, "Rama1", "Norm1", "Tipif1", "Calib1", "Arma-mn.$$$")
+        File.Move(arma, arma & ".bak")
+        Assert.Equal({"No se ha podido escribir el archivo Datgen.dat."}, Valida("40", "20", crear:=False))
+        Assert.Equal(0, Principal.TreeView1.SelectedNode.Nodes.Count)
+        File.Move(arma & ".bak", arma)
         Assert.Empty(Valida("40", "20", crear:=False))
         Dim valid = Path.Combine(carpeta, "Rama1", "Norm1", "Tipif1", "Calib1", "Valid1")
         CompruebaValidacion(valid, 10, Path.Combine(carpeta, "Rama1", "Estqmhis.res"), "Medqmsnt.res", "S2")
@@ -332,6 +342,9 @@ Public Class PruebasCalculo
         Assert.Equal({"S2", "S3", "S4"}, ca.LB_Sin.Items.Cast(Of String))
         Assert.Empty(ca.LB_Con.Items)
         mueve(ca.LB_Sin, ca.Button1)
+        ' Seleccionar sin marcar una secundaria asignada no la devuelve a las libres.
+        ca.CLB_Principales.SelectedIndex = 1
+        Assert.Equal({"S4"}, ca.LB_Sin.Items.Cast(Of String))
         ca.CLB_Principales.SetItemChecked(3, True)
         ca.CLB_Principales.SelectedIndex = 3
         Assert.Empty(ConDialogos(Sub() ca.BT_Next.PerformClick()))
@@ -351,10 +364,20 @@ Public Class PruebasCalculo
         Dim grupos = datgen.IndexOf("NÚMERO DE ESTACIONES SECUNDARIAS (E.S) POR GRUPO -ORDEN DE LAS E.S")
         Assert.Equal({"2" & vbTab & "2" & vbTab & "3", "0"}, datgen.Skip(grupos + 1).Take(2))
         Dim previos = datgen.IndexOf("CAUDALES PREVIOS A LOS INICIALES (mes -1. AR(2))")
-        Assert.Equal({"10", "10", "PARÁMETROS DEL MODELO ARMA"}, datgen.Skip(previos + 1).Take(3))
+        Assert.Equal({"10.5", "10.5", "PARÁMETROS DEL MODELO ARMA"}, datgen.Skip(previos + 1).Take(3))
         Assert.Equal("¿ANULAR LOS CAUDALES NEGATIVOS(s/n)?", datgen(datgen.Count - 2))
+        ' AR(2) sin Lane, validado con la coma decimal del español.
+        Selecciona(Principal.TreeView1.SelectedNode.Parent.Parent.Parent.Parent)
+        Calibra("RB_AR2")
+        Dim cultura = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-ES")
+        Try
+            Assert.Empty(Valida("10", "10"))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = cultura
+        End Try
         Dim antes = Arbol()
-        Assert.Equal(Enumerable.Range(0, 11), antes.Select(Function(l) CInt(l.Split(" "c)(0))))
+        Assert.Equal(Enumerable.Range(0, 11).Concat(Enumerable.Range(7, 4)), antes.Select(Function(l) CInt(l.Split(" "c)(0))))
         Assert.Contains("4 Norm. Ln", antes)
 
         AbreProyecto(Path.Combine(carpeta, "Todo.msw"))
@@ -372,6 +395,9 @@ Public Class PruebasCalculo
             End If
         Loop
         Assert.Equal(10, nodo.Level)
+        ' Los caudales previos de mes 0 y mes -1 del AR(2) sin Lane vuelven a su tabla.
+        Selecciona(nodo.Parent.Parent.Parent.Parent.Nodes(1).Nodes(0).Nodes(0))
+        Assert.All(Pantalla(Of Validacion)().DG_caudales.Rows.Cast(Of DataGridViewRow), Sub(f) Assert.Equal(New Object() {10.5, 10.5}, {f.Cells(1).Value, f.Cells(2).Value}))
         Selecciona(Principal.TreeView1.Nodes(0).Nodes(0))
         Assert.Equal(1, Pantalla(Of OpModelacion)().DG_Umbrales.Rows.Count)
         Selecciona(nodo.Parent.Parent.Parent)
