@@ -183,6 +183,8 @@ Public Class Form1
         End If
 
         arrayLineas = Split(primeraLinea, vbNewLine).ToList      'Convierte string a lista de string
+        ' A file with no data row is left as it is; SeleccionSeries then reports its format.
+        If arrayLineas.Count < 6 Then Exit Sub
 
         '***** //Compruebo la primera observación y la borro si es diferente de octubre (hasta que la observación sea de octubre)
 

@@ -47,6 +47,7 @@ Public Class NuevoProy
             If .ShowDialog = DialogResult.OK Then _
                 Me.TB_Aport.Text = .FileName
         End With
+        fdbArchAprt.Dispose()
         fdbArchAprt = Nothing
 
     End Sub

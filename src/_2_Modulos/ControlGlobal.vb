@@ -42,6 +42,9 @@ Public Class ControlGlobal
             GC.WaitForPendingFinalizers()
         End Try
 
+        ' A failure while importing or saving is shown, and the workbook is closed unsaved and
+        ' Excel released, as above.
+        Try
         For i As Integer = 0 To vectorArchivos.Length - 1
             ' Missing files are skipped and get no sheet, so n_pestaña counts only imported files.
             If IO.File.Exists(IO.Path.Combine(ruta, vectorArchivos(i))) Then
@@ -113,6 +116,15 @@ Public Class ControlGlobal
         vbaModule = Nothing
 
         xlWorkBk.SaveAs(IO.Path.Combine(ruta, nomFile & ".xlsx"))
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
+            xlWorkBk.Close(False)
+            xlApp.Quit()
+
+            ReleaseObject(xlWorkBk)
+            ReleaseObject(xlApp)
+            Exit Sub
+        End Try
         xlApp.ActiveWorkbook.Close()
         xlApp.Application.Quit()
         xlApp.Quit()

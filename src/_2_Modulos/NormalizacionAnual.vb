@@ -126,9 +126,9 @@ Public Class NormalizacionAnual
             MsgBox("Debe seleccionar alguna función")
             Exit Sub
         ElseIf ComboBox1.SelectedIndex = 3 Then
-            ' Index 3 is "(Q-a)^b" in the designer's item order. The check only rejects empty a or
-            ' b, not text that is not a number.
-            If TB_a.Text = "" Or TB_b.Text = "" Then
+            ' Index 3 is "(Q-a)^b" in the designer's item order. a and b must be numbers; they are
+            ' kept with a decimal point, so the item and the saved string split as BT_Next expects.
+            If Not IsNumeric(TB_a.Text) Or Not IsNumeric(TB_b.Text) Then
                 MsgBox("Falta información de los parámetros 'a' o 'b' en alguno de los meses.")
                 Exit Sub
             End If
@@ -144,7 +144,7 @@ Public Class NormalizacionAnual
                 End If
             Next
             If ComboBox1.SelectedIndex = 3 Then 'Función [Q-a]^b
-                LB_funciones.Items(selInd) = ComboBox1.SelectedItem & " (a:" & TB_a.Text & " b:" & TB_b.Text & ")"
+                LB_funciones.Items(selInd) = ComboBox1.SelectedItem & " (a:" & CDbl(TB_a.Text).ToString(Globalization.CultureInfo.InvariantCulture) & " b:" & CDbl(TB_b.Text).ToString(Globalization.CultureInfo.InvariantCulture) & ")"
             Else : LB_funciones.Items(selInd) = ComboBox1.SelectedItem
             End If
         Next
@@ -163,7 +163,7 @@ Public Class NormalizacionAnual
                 Exit Sub
             Else
                 ' Items look like "(Q-a)^b (a:7.2 b:0.5)", so the first space-separated token is
-                ' the function name; a or b containing a space would shift the tokens read below.
+                ' the function name; a and b are numbers with no space, as BT_Asignar writes them.
                 Dim FuncInd As String : FuncInd = Split(LB_funciones.Items(i), " ")(0) 'primera parte del listbox: la función
                 Select Case FuncInd
                     Case "Q^0.5"
@@ -274,17 +274,21 @@ Public Class NormalizacionAnual
         End Try
 
         ' mash.exe runs with the result folder as working directory, and the previous directory is
-        ' restored afterwards. Shell waits at most 30000 ms; after that the code continues even if
-        ' the model is still running.
+        ' restored afterwards. Shell waits at most 30000 ms; if the model is still running then,
+        ' the click ends without a result.
         Dim CurDir As String = Directory.GetCurrentDirectory.ToString
 
         ' Establecer el directorio temporal
         Directory.SetCurrentDirectory(Ruta)
 
         ' Ejecutar el proceso shell y esperar
-        Shell("""" & Application.StartupPath & "\mash.exe" & """", AppWinStyle.Hide, True, 30000)
+        Dim IdMash As Integer = Shell("""" & Application.StartupPath & "\mash.exe" & """", AppWinStyle.Hide, True, 30000)
 
         Directory.SetCurrentDirectory(CurDir)
+        If IdMash <> 0 Then
+            MsgBox("El programa de cálculo MASH.EXE no ha terminado en 30 segundos.")
+            Exit Sub
+        End If
 
         Dim NuevaNormal As New ResultNormalizacion
 

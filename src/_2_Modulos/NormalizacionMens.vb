@@ -392,6 +392,7 @@ Public Class NormalizacionMens
                 Archivo.Close()
             End Using
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
             Exit Sub
         End Try
 

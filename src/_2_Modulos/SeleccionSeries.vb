@@ -70,10 +70,10 @@ Public Class SeleccionSeries
 
         vect = Split(_sLine, vbCrLf)
 
-        ' A final CRLF leaves an empty last element, which would otherwise be read as a data row.
-        If vect(vect.Length - 1) = "" Then
+        ' Final CRLFs leave empty last elements, which would otherwise be read as data rows.
+        Do While vect.Length > 0 AndAlso vect(vect.Length - 1) = ""
             ReDim Preserve vect(vect.Length - 2)
-        End If
+        Loop
 
         Dim Nseries As Integer
         Try
@@ -121,7 +121,11 @@ Public Class SeleccionSeries
             LB_Periodo.Text = CStr(_matrixAll(0, 0)) & "-" & CStr(_matrixAll(0, _matrixAll.GetLongLength(1) - 1))
 
         Catch ex As Exception
-
+            ' A value that is not a number or a row with more columns stops the reading, as above.
+            MsgBox("El archivo seleccionado no tiene el formato correcto.")
+            LB_NumSeries.Text = ""
+            LB_Periodo.Text = ""
+            BT_Next.Enabled = False
         End Try
 
     End Sub
@@ -181,7 +185,7 @@ Public Class SeleccionSeries
         End If
 
         Dim vect() As Object = Split(_sLine, vbCrLf)
-        If IsNumeric(vect(3)) = False Then
+        If vect.Length < 4 OrElse IsNumeric(vect(3)) = False Then
             MsgBox("Error en el archivo de aportaciones. Formato incorrecto.")
             Exit Sub
         End If
@@ -281,6 +285,9 @@ Public Class SeleccionSeries
 
                 If dt_DatosGenerales.Rows.Count = 0 Then
                     MsgBox("Error en alguna rama.")
+                    For i As Integer = 0 To CLB_Series.Items.Count - 1
+                        CLB_Series.SetItemChecked(i, False)
+                    Next
                 Else
                     'Preparar los elementos del control
                     Dim ruta As String = System.IO.Path.Combine(MyControlGlobal.DiccionarioRutas.Item(Guid.Empty), dt_DatosGenerales.Rows(0)("Directorio").ToString.Trim("\"c))
@@ -399,7 +406,8 @@ Public Class SeleccionSeries
                 sw_aport.Close()
             End Using
         Catch ex As Exception
-
+            MsgBox("No se ha podido escribir el archivo " & newArchAporta & ".")
+            Exit Sub
         End Try
 
         'Preparar los elementos del control

@@ -143,7 +143,8 @@ Public Class Tipificacion
                 writer.Close()
             End Using
         Catch ex As Exception
-            ' A write failure ends the click with no message.
+            ' A write failure ends the click with its message.
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
             Exit Sub
         End Try
 
@@ -182,6 +183,7 @@ Public Class Tipificacion
                     writer2.Close()
                 End Using
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Critical)
                 Exit Sub
             End Try
 
@@ -195,10 +197,14 @@ Public Class Tipificacion
             ' mash.exe is started with the result folder as current directory, and the previous
             ' directory is restored afterwards.
             System.IO.Directory.SetCurrentDirectory(RutaDescargada)
-            ' Shell waits at most 30000 ms; after that the code goes on whether or not mash.exe
-            ' has finished.
-            Shell("""" & Application.StartupPath & "\mash.exe""", AppWinStyle.Hide, True, 30000)
+            ' Shell waits at most 30000 ms; if mash.exe has not finished then, the click ends
+            ' without a result.
+            Dim IdMash As Integer = Shell("""" & Application.StartupPath & "\mash.exe""", AppWinStyle.Hide, True, 30000)
             System.IO.Directory.SetCurrentDirectory(ActualPath)
+            If IdMash <> 0 Then
+                MsgBox("El programa de cálculo MASH.EXE no ha terminado en 30 segundos.")
+                Exit Sub
+            End If
 
         ElseIf Escala = "anual" Then
 
@@ -208,6 +214,7 @@ Public Class Tipificacion
                     writer2.Close()
                 End Using
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Critical)
                 Exit Sub
             End Try
 
@@ -217,8 +224,12 @@ Public Class Tipificacion
             'Efectuamos el Calculo
             Dim ActualPath As String = System.IO.Directory.GetCurrentDirectory().ToString()
             System.IO.Directory.SetCurrentDirectory(RutaDescargada)
-            Shell("""" & Application.StartupPath & "\mash.exe""", AppWinStyle.Hide, True, 30000)
+            Dim IdMash As Integer = Shell("""" & Application.StartupPath & "\mash.exe""", AppWinStyle.Hide, True, 30000)
             System.IO.Directory.SetCurrentDirectory(ActualPath)
+            If IdMash <> 0 Then
+                MsgBox("El programa de cálculo MASH.EXE no ha terminado en 30 segundos.")
+                Exit Sub
+            End If
 
         Else
             MsgBox("No está programado la Desagregación Temporal...")

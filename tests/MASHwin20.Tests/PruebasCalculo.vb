@@ -90,7 +90,17 @@ Public Class PruebasCalculo
         Pantalla(Of ResultEstadisticos)().BT_Next.PerformClick()
         Dim na = Pantalla(Of NormalizacionAnual)()
         Assert.Equal({"Hay alguna estación a la que no se le ha asignado una función. No se puede continuar."}, ConDialogos(Sub() na.BT_Next.PerformClick()))
-        Assert.Empty(NormalizaAnual(0, crear:=False))
+        ' (Q-a)^b con a = 0 y b = 0,5, escrito con la coma decimal del español, es Q^0.5.
+        na.TB_a.Text = "0"
+        na.TB_b.Text = "0,5"
+        Dim cultura = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-ES")
+        Try
+            Assert.Empty(NormalizaAnual(3, crear:=False))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = cultura
+        End Try
+        Assert.Equal("(Q-a)^b (a:0 b:0.5)", na.LB_funciones.Items(0))
         Dim rama2 = Path.Combine(carpeta, "Rama2")
         Dim totales = Columna(Lineas(Path.Combine(rama2, "caudalea.dat")), 5, 2).Select(Function(v) Math.Sqrt(v))
         Dim estad = Lineas(Path.Combine(rama2, "Norm1", "Estadqan.res"))

@@ -79,6 +79,28 @@ Public Class PruebasProyecto
         Assert.Equal(5 + 36, lineas.Length)
         Dim esquema = Consulta(Path.Combine(carpeta, "Sel.msw"), "SELECT Nivel, Opc_Cadena, Nombre_Nodo FROM MW_Esquema")
         Assert.Equal("0,2", esquema.Rows(0)("Opc_Cadena"))
+
+        ' Las líneas en blanco de más al final no dan filas; un valor que no es un número, o un
+        ' archivo sin datos, se rechazan con su mensaje.
+        Dim trabajo = CarpetaNueva()
+        Dim aport = EscribeAportaciones(trabajo, {"S1", "S2"}, 3)
+        File.AppendAllText(aport, vbCrLf & vbCrLf, Encoding.Default)
+        Arranca()
+        ConDialogos(Sub() Principal.NuevoProyectoToolStripMenuItem.PerformClick(), Proyecto("Blancos", trabajo, aport))
+        ConDialogos(Sub() SeleccionaSeries(0))
+        Assert.Equal(5 + 36, File.ReadAllText(Path.Combine(trabajo, "Blancos", "Rama1", "caudalem.dat")).TrimEnd(vbCr, vbLf).Split(vbLf).Length)
+        Dim copia = Path.Combine(trabajo, "Blancos", "aportaciones.txt")
+        Dim filas = Split(File.ReadAllText(copia, Encoding.Default), vbCrLf)
+        filas(9) = filas(9).Substring(0, filas(9).LastIndexOf(vbTab)) & vbTab & "n/d"
+        File.WriteAllText(copia, String.Join(vbCrLf, filas), Encoding.Default)
+        AbreProyecto(Path.Combine(trabajo, "Blancos", "Blancos.msw"))
+        Principal.TreeView1.SelectedNode = Principal.TreeView1.Nodes(0)
+        Assert.False(Pantalla(Of SeleccionSeries)().BT_Next.Enabled)
+        File.WriteAllText(aport, "Aportaciones" & vbCrLf, Encoding.Default)
+        Arranca()
+        textos = ConDialogos(Sub() Principal.NuevoProyectoToolStripMenuItem.PerformClick(), Proyecto("Corto", trabajo, aport))
+        Assert.Equal({"Error en el archivo de aportaciones. Formato incorrecto.", "El archivo seleccionado no tiene el formato correcto."}, textos.Skip(1))
+        Assert.False(Pantalla(Of SeleccionSeries)().BT_Next.Enabled)
     End Sub
 
     <Fact>
@@ -161,6 +183,11 @@ Public Class PruebasProyecto
         Assert.Equal({"0 Excel", "1 Opc. Modelación 1", "2 Resultados Est. 1"}, Arbol())
         Dim res = Pantalla(Of ResultEstadisticos)()
         Assert.StartsWith("ESTADISTICOS", res.RichTextBox1.Text)
+        ' Un libro que no se puede guardar se avisa, y el intento siguiente lo guarda.
+        Dim destino = Path.Combine(carpeta, "Rama1", "Result_Estadísticos.xlsx")
+        Directory.CreateDirectory(destino)
+        Assert.Single(ConDialogos(Sub() res.BT_Excel.PerformClick()))
+        Directory.Delete(destino)
         Dim textos = ConDialogos(Sub() res.BT_Excel.PerformClick())
 
         Dim libro = Directory.GetFiles(Path.Combine(carpeta, "Rama1"), "*.xlsx").Single
