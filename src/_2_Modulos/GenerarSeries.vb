@@ -167,7 +167,7 @@ Public Class GenerarSeries
     ''' <summary>
     ''' Only applies to AR(2). With no row list, every row's second value is editable.
     ''' </summary>
-    Private Sub DatagridTest_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG_Caudales.CellFormatting
+    Private Sub DG_Caudales_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG_Caudales.CellFormatting
         If ModeloArma = 2 Then 'Dos valores de partida
             If e.ColumnIndex = 2 Then
                 If _vectAuz IsNot Nothing Then

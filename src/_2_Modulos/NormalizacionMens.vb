@@ -118,7 +118,7 @@ Public Class NormalizacionMens
     ''' loop, station loading), not only after user edits. Only column 0 triggers it; writing to
     ''' columns 1 and 2 does not re-enter.
     ''' </summary>
-    Private Sub DG_funciones_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG_funciones.CellValueChanged
+    Private Sub DG_funciones_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG_funciones.CellValueChanged
         'Esto sólo afecta a la columa 1  de las funciones
         If e.ColumnIndex = 0 Then
             If e.RowIndex <> -1 Then
@@ -469,12 +469,12 @@ Public Class NormalizacionMens
     ''' Bound to MouseClick, not CheckedChanged. Setting Checked from code does not run this, which
     ''' is why InfoDesdeBd and BT_Next_Click set SelectionMode and BT_Asignar themselves.
     ''' </summary>
-    Private Sub RB_Asignacion_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RB_Asignacion.MouseClick
+    Private Sub RB_Asignacion_MouseClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles RB_Asignacion.MouseClick
         LB_Estac.SelectionMode = SelectionMode.MultiExtended
         BT_Asignar.Enabled = True
     End Sub
 
-    Private Sub RB_Consulta_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RB_Consulta.MouseClick
+    Private Sub RB_Consulta_MouseClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles RB_Consulta.MouseClick
         LB_Estac.SelectionMode = SelectionMode.One
         BT_Asignar.Enabled = False
     End Sub
@@ -547,7 +547,7 @@ Public Class NormalizacionMens
         Next
     End Sub
 
-    Private Sub TBb_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TB_b.TextChanged
+    Private Sub TB_b_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TB_b.TextChanged
         For i = 0 To 11
             DG_funciones.Rows(i).Cells(2).Value = TB_b.Text
         Next

@@ -18,7 +18,7 @@ Public Class ResultSeries
 
         ' RadioButton1 starts checked and no click fires on load, so its handler is called
         ' directly to fill the text box.
-        RadioButton1_CheckedChanged(New Object(), New EventArgs())
+        RadioButton1_MouseClick(New Object(), New EventArgs())
 
     End Sub
 
@@ -26,7 +26,7 @@ Public Class ResultSeries
     ''' Wired to MouseClick rather than CheckedChanged, so selecting the option with the keyboard
     ''' does not reload the text.
     ''' </summary>
-    Private Sub RadioButton1_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton1.MouseClick
+    Private Sub RadioButton1_MouseClick(sender As Object, e As EventArgs) Handles RadioButton1.MouseClick
 
         Dim archivoSeries = _rutaResultados & "\Sinteticas.res"
 
@@ -39,7 +39,7 @@ Public Class ResultSeries
 
     End Sub
 
-    Private Sub RadioButton2_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton2.MouseClick
+    Private Sub RadioButton2_MouseClick(sender As Object, e As EventArgs) Handles RadioButton2.MouseClick
 
         Dim archivoSeries = _rutaResultados & "\Sinteticas.res"
 

@@ -332,11 +332,11 @@ Public Class SeleccionSeries
     ''' These handlers are bound to MouseClick, not CheckedChanged, so setting Checked from
     ''' Inicializa does not reread the file or rewrite Formato.
     ''' </summary>
-    Private Sub RB_ANSI_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RB_ANSI.MouseClick
+    Private Sub RB_ANSI_MouseClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RB_ANSI.MouseClick
         CambioFormatoArchivo("ANSI", 1)
     End Sub
 
-    Private Sub RB_UTF8_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RB_UTF8.MouseClick
+    Private Sub RB_UTF8_MouseClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RB_UTF8.MouseClick
         ' Lectura treats any value other than "ANSI" as UTF-8.
         CambioFormatoArchivo("utf8", 0)
     End Sub

@@ -94,7 +94,7 @@ Public Class Tipificacion
         Next
     End Sub
 
-    Private Sub TipificacionMens_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Tipificacion_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Annual series have no Fourier option, and the lag unit label follows the scale.
         If Escala <> "mensual" Then

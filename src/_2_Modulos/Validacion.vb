@@ -1108,7 +1108,7 @@ Namespace _2_Modulos
             DG_caudales.RowHeadersDefaultCellStyle.Font = New Font("Microsoft Sans Serif", 8.25!, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
         End Sub
 
-        Private Sub DatagridTest_CellFormatting(sender As System.Object, e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG_caudales.CellFormatting
+        Private Sub DG_caudales_CellFormatting(sender As System.Object, e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG_caudales.CellFormatting
             If Me.ModeloArma = 2 Then
                 If e.ColumnIndex = 2 Then
                     ' When _vectAuz is Nothing there is no spatial disaggregation, so every
