@@ -220,7 +220,7 @@ Public Class EditorBda
 
             If (version < 2.09) Then
                 If CreaTablasMW2_1() Then
-                    ActualiazaIDs()
+                    ActualizaIDs()
                     If InsertSql("UPDATE (Modelos) SET Version =2.1 where CodModelo=12") Then
                     Else
                         res = 1
@@ -315,7 +315,7 @@ Public Class EditorBda
 
     End Function
 
-    Private Sub ActualiazaIDs()
+    Private Sub ActualizaIDs()
         Dim dt As DataTable
         Dim dic As Dictionary(Of String, Guid)
 

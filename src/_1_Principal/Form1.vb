@@ -169,29 +169,29 @@ Public Class Form1
     Private Sub CompruebaInicioSeries()
         'Compruebo si la primera observación empieza en octubre y la última termina en septiembre
 
-        Dim primeraLinea As String
+        Dim contenidoArchivo As String
         Dim arrayLineas As List(Of String)
         Dim cambios As Boolean = False
 
         If IO.File.Exists(_archivoAportaciones) Then
             ' The file is read and written back with the system ANSI code page, so its text keeps
             ' the same encoding.
-            primeraLinea = My.Computer.FileSystem.ReadAllText(_archivoAportaciones, Encoding.Default)
+            contenidoArchivo = My.Computer.FileSystem.ReadAllText(_archivoAportaciones, Encoding.Default)
         Else
             MsgBox("No se encuentra el archivo " & _archivoAportaciones & ".", MsgBoxStyle.Critical, "¡Atención!")
             Exit Sub
         End If
 
-        arrayLineas = Split(primeraLinea, vbNewLine).ToList      'Convierte string a lista de string
+        arrayLineas = Split(contenidoArchivo, vbNewLine).ToList      'Convierte string a lista de string
         ' A file with no data row is left as it is; SeleccionSeries then reports its format.
         If arrayLineas.Count < 6 Then Exit Sub
 
         '***** //Compruebo la primera observación y la borro si es diferente de octubre (hasta que la observación sea de octubre)
 
-        Dim COrig As Integer
-        Do Until COrig = 10 '(Mes de octubre)
-            COrig = CInt(arrayLineas(5).Split(vbTab)(1)) 'Obtengo la posición 1 de la muestra (el mes)
-            If Not COrig = 10 Then '(Mes de octubre)
+        Dim mes As Integer
+        Do Until mes = 10 '(Mes de octubre)
+            mes = CInt(arrayLineas(5).Split(vbTab)(1)) 'Obtengo la posición 1 de la muestra (el mes)
+            If Not mes = 10 Then '(Mes de octubre)
                 arrayLineas.RemoveAt(5)
                 cambios = True
             End If
@@ -209,12 +209,12 @@ Public Class Form1
 
         'Compruebo la última observación
 
-        COrig = CInt(arrayLineas(l).Split(vbTab)(1))
+        mes = CInt(arrayLineas(l).Split(vbTab)(1))
         ' Rows are dropped from the end until the last observation is September (9). For example,
         ' a series ending in November loses its November and October rows.
-        Do Until COrig = 9 ' "9" Es el mes de septiembre
-            COrig = CInt(arrayLineas(l).Split(vbTab)(1)) 'Obtengo la posición 1 de la muestra (el mes)
-            If Not COrig = 9 Then '(Mes de septiembre)
+        Do Until mes = 9 ' "9" Es el mes de septiembre
+            mes = CInt(arrayLineas(l).Split(vbTab)(1)) 'Obtengo la posición 1 de la muestra (el mes)
+            If Not mes = 9 Then '(Mes de septiembre)
                 arrayLineas.RemoveAt(l)
                 l = l - 1
                 cambios = True
@@ -459,30 +459,30 @@ Public Class Form1
 
     Private Sub BorrarElementoToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BorrarElementoToolStripMenuItem.Click
 
-        Dim tresNodActual As TreeNode
+        Dim nodoSeleccionado As TreeNode
 
-        tresNodActual = TreeView1.SelectedNode
+        nodoSeleccionado = TreeView1.SelectedNode
 
-        If tresNodActual.Level = 0 Then
+        If nodoSeleccionado.Level = 0 Then
             MsgBox("No se puede eliminar este nodo.")
             Exit Sub
         End If
 
-        If MsgBox("¿Desea borrar el elemento: '" & tresNodActual.Text & "'?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+        If MsgBox("¿Desea borrar el elemento: '" & nodoSeleccionado.Text & "'?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
 
             _bdMash.AbrirBda()
 
-            BorrarNodosBaseDatos(tresNodActual)
+            BorrarNodosBaseDatos(nodoSeleccionado)
 
             ' Level-1 nodes also have a MW_DatosGenerales row keyed by their own Guid.
-            If tresNodActual.Level = 1 Then
-                _bdMash.InsertSql2("DELETE MW_DatosGenerales.*, MW_DatosGenerales.Id FROM MW_DatosGenerales WHERE (((MW_DatosGenerales.Id)='" & tresNodActual.Tag.ToString & "'));")
+            If nodoSeleccionado.Level = 1 Then
+                _bdMash.InsertSql2("DELETE MW_DatosGenerales.*, MW_DatosGenerales.Id FROM MW_DatosGenerales WHERE (((MW_DatosGenerales.Id)='" & nodoSeleccionado.Tag.ToString & "'));")
             End If
 
             _bdMash.CerrarBda()
 
-            Dim padreDir = _diccionarioRutas(CType(tresNodActual.Parent.Tag, Guid))
-            Dim directorioBorrar = _diccionarioRutas(CType(tresNodActual.Tag, Guid))
+            Dim padreDir = _diccionarioRutas(CType(nodoSeleccionado.Parent.Tag, Guid))
+            Dim directorioBorrar = _diccionarioRutas(CType(nodoSeleccionado.Tag, Guid))
 
             ' A module with its own folder is deleted along with that folder. A module that shares
             ' its parent's folder only loses its subfolders, so the parent's files stay.
@@ -496,7 +496,7 @@ Public Class Form1
             End If
 
             ' The node is removed from the tree only after its database rows and folders.
-            tresNodActual.Remove()
+            nodoSeleccionado.Remove()
         End If
 
 
@@ -507,12 +507,12 @@ Public Class Form1
         ' A right-click first selects the node under the cursor, so the delete menu acts on that
         ' node. The root gets no menu, matching the check in the delete handler.
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            Dim poin As Point
-            poin = New Point(e.X, e.Y)    'Nodo sobre el que se clica
+            Dim punto As Point
+            punto = New Point(e.X, e.Y)    'Nodo sobre el que se clica
 
             '***** //Compruebo si existe o no un nodo en las coordenadas de este punto
             Dim ElNodo As TreeNode
-            ElNodo = TreeView1.GetNodeAt(poin)
+            ElNodo = TreeView1.GetNodeAt(punto)
 
             If ElNodo Is Nothing Then                   'No hay nodo
                 Exit Sub
@@ -522,7 +522,7 @@ Public Class Form1
 
             If ElNodo.Level = 0 Then Exit Sub
 
-            ContextMenuStrip1.Show(TreeView1, poin)
+            ContextMenuStrip1.Show(TreeView1, punto)
         End If
     End Sub
 

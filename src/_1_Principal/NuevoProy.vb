@@ -38,17 +38,17 @@ Public Class NuevoProy
     Private Sub BT_Aport_Click(sender As Object, e As EventArgs) Handles BT_Aport.Click
 
         ' selecciona el archivo de aportaciones
-        Dim fdbArchAprt As New OpenFileDialog()
+        Dim ofdArchAport As New OpenFileDialog()
 
-        With fdbArchAprt
+        With ofdArchAport
             .Title = "Seleccione el archivo de Aportaciones para MASHwin2.0"
             ' Starts in the working folder only when it already exists.
             If Directory.Exists(TB_Path.Text) Then .InitialDirectory = TB_Path.Text
             If .ShowDialog = DialogResult.OK Then _
                 Me.TB_Aport.Text = .FileName
         End With
-        fdbArchAprt.Dispose()
-        fdbArchAprt = Nothing
+        ofdArchAport.Dispose()
+        ofdArchAport = Nothing
 
     End Sub
 

@@ -20,7 +20,7 @@ Public Class NormalizacionAnual
 
         Dim NodoSelec As TreeNode = Form1.TreeView1.SelectedNode
 
-        Dim ThreeNo As TreeNode
+        Dim ResulNorm As TreeNode
 
         For Each _Row As DataRow In MyDatatable.Rows
 
@@ -78,12 +78,12 @@ Public Class NormalizacionAnual
 
                 Me.Enabled = False
 
-                ThreeNo = NodoSelec.Nodes.Add(_Row("Nombre_Nodo"))
-                ThreeNo.Tag = _IdHijo
-                ThreeNo.SelectedImageIndex = 9
-                ThreeNo.ImageIndex = 8
+                ResulNorm = NodoSelec.Nodes.Add(_Row("Nombre_Nodo"))
+                ResulNorm.Tag = _IdHijo
+                ResulNorm.SelectedImageIndex = 9
+                ResulNorm.ImageIndex = 8
                 Form1.TreeView1.ExpandAll()
-                Form1.TreeView1.SelectedNode = ThreeNo
+                Form1.TreeView1.SelectedNode = ResulNorm
 
                 NuevaNormal.ResultNormMens_Load()
                 NuevaNormal.InfoDesdeBd()
@@ -332,12 +332,12 @@ Public Class NormalizacionAnual
         ' The assignment panel stays disabled once a result node exists.
         Me.Enabled = False
         ' Count is read before Add, giving the same number as the name stored in the database.
-        Dim ThreeNo = NodoSel.Nodes.Add("Resultados Norm. " + CStr(NodoSel.Nodes.Count + 1))
-        ThreeNo.Tag = _Guid
-        ThreeNo.SelectedImageIndex = 9
-        ThreeNo.ImageIndex = 8
+        Dim ResulNorm = NodoSel.Nodes.Add("Resultados Norm. " + CStr(NodoSel.Nodes.Count + 1))
+        ResulNorm.Tag = _Guid
+        ResulNorm.SelectedImageIndex = 9
+        ResulNorm.ImageIndex = 8
         Form1.TreeView1.ExpandAll()
-        Form1.TreeView1.SelectedNode = ThreeNo
+        Form1.TreeView1.SelectedNode = ResulNorm
 
         'Carga las series generadas en datagrid view
         NuevaNormal.ResultNormMens_Load()

@@ -191,9 +191,9 @@ Public Class SeleccionSeries
         End If
 
         Dim textFechas As String = vect(4)
-        Dim txtFechas() As String
+        Dim nombresSeries() As String
 
-        ReDim txtFechas(0)
+        ReDim nombresSeries(0)
         Dim vFechas() As Object = Split(textFechas, CStr(Chr(34)))
         If vFechas.Length = 1 Then
             vFechas = Split(textFechas, vbTab)
@@ -201,37 +201,37 @@ Public Class SeleccionSeries
             ' BT_Next_Click writes. The remaining fields are the series names.
             _textFechas = Chr(34) & vFechas(0) & Chr(34) & vbTab & Chr(34) & vFechas(1) & Chr(34)
             For i As Integer = 2 To vFechas.Length - 1
-                txtFechas(i - 2) = CStr(vFechas(i))
-                ReDim Preserve txtFechas(txtFechas.Length)
+                nombresSeries(i - 2) = CStr(vFechas(i))
+                ReDim Preserve nombresSeries(nombresSeries.Length)
             Next
             ' Each pass fills the last slot and then adds one more, so the loop always leaves one
             ' unfilled slot, which this drops. With no series names the result is an empty array.
-            ReDim Preserve txtFechas(txtFechas.Length - 2)
+            ReDim Preserve nombresSeries(nombresSeries.Length - 2)
         Else
             _textFechas = Chr(34) & vFechas(1) & Chr(34) & vbTab & Chr(34) & vFechas(3) & Chr(34)
             ' In the quoted form, splitting on the quote character leaves the names at odd
             ' indexes. For "A"<tab>"B"<tab>"S1"<tab>"S2" the parts are "", A, tab, B, tab, S1,
             ' tab, S2, "" (9 parts), so i runs from 0 to 9/2-3.5 = 1 and picks parts 5 and 7.
             For i As Double = 0 To vFechas.Length / 2 - 3.5
-                txtFechas(CInt(i)) = CStr(vFechas(CInt(5 + (i * 2))))
-                ReDim Preserve txtFechas(txtFechas.Length)
+                nombresSeries(CInt(i)) = CStr(vFechas(CInt(5 + (i * 2))))
+                ReDim Preserve nombresSeries(nombresSeries.Length)
             Next
-            ReDim Preserve txtFechas(txtFechas.Length - 2)
+            ReDim Preserve nombresSeries(nombresSeries.Length - 2)
         End If
 
-        For i As Integer = 0 To txtFechas.Length - 1
+        For i As Integer = 0 To nombresSeries.Length - 1
             Dim j As Integer = i + 1
-            For j = i + 1 To txtFechas.Length - 1
-                If txtFechas(j) = txtFechas(i) Then
+            For j = i + 1 To nombresSeries.Length - 1
+                If nombresSeries(j) = nombresSeries(i) Then
                     ' Later copies of a repeated name get "_(1)" appended, so the value
                     ' comparisons that map checked items back to indexes can tell repeats apart.
-                    txtFechas(j) = txtFechas(i) & "_(1)"
+                    nombresSeries(j) = nombresSeries(i) & "_(1)"
                 End If
             Next
         Next
 
-        For i As Integer = 0 To txtFechas.Length - 1
-            CLB_Series.Items.Add(txtFechas(i))
+        For i As Integer = 0 To nombresSeries.Length - 1
+            CLB_Series.Items.Add(nombresSeries(i))
         Next
 
         TB_Aportaciones.Text = _sLine

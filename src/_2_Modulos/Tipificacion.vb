@@ -268,12 +268,12 @@ Public Class Tipificacion
         End If
 
         'Primero obtenemos un Guid que nos servirá para la BdInterna
-        Dim GuidProject As Guid = System.Guid.NewGuid()
+        Dim IdThisNode As Guid = System.Guid.NewGuid()
 
         'Añadimos los datos a la clase
-        MyControlGlobal.DiccionarioControles.Add(GuidProject, Tipificar)
+        MyControlGlobal.DiccionarioControles.Add(IdThisNode, Tipificar)
         ' Same folder as this node, matching what InfoDesdeBd registers for a reloaded result.
-        MyControlGlobal.DiccionarioRutas.Add(GuidProject, RutaDescargada)
+        MyControlGlobal.DiccionarioRutas.Add(IdThisNode, RutaDescargada)
 
         'Creamos el ControlGlobal y se lo asignamos al ControlPadre
         Dim NuevoControlGlobal As New ControlGlobal(MyControlGlobal.DiccionarioRutas, MyControlGlobal.DiccionarioControles, MyControlGlobal.BdMash)
@@ -288,7 +288,7 @@ Public Class Tipificacion
         Dim CadenaInsert = "INSERT INTO MW_Esquema(Id_nodo, Id_Parent, Nivel, Opc_Indice, Opc_Cadena, Nombre_Nodo) VALUES "
         ' The number is taken before the tree node is added, so the database and tree names match;
         ' with two children the name is "Resultados Tipif. 3".
-        CadenaInsert += "('" & GuidProject.ToString & "','" & Nodo_Seleccionado.Tag.ToString & "', 6, " & ind & ", '" & Cadena.Replace("'", "''") & "', 'Resultados Tipif. " & Nodo_Seleccionado.Nodes.Count + 1 & "')"
+        CadenaInsert += "('" & IdThisNode.ToString & "','" & Nodo_Seleccionado.Tag.ToString & "', 6, " & ind & ", '" & Cadena.Replace("'", "''") & "', 'Resultados Tipif. " & Nodo_Seleccionado.Nodes.Count + 1 & "')"
         MyControlGlobal.BdMash.InsertSql2(CadenaInsert)
 
         MyControlGlobal.BdMash.CerrarBda()
@@ -297,7 +297,7 @@ Public Class Tipificacion
 
         'Creando un Nodo en el TreeView
         Dim MyNewNode As TreeNode = Nodo_Seleccionado.Nodes.Add("Resultados Tipif. " & Nodo_Seleccionado.Nodes.Count + 1)
-        MyNewNode.Tag = GuidProject
+        MyNewNode.Tag = IdThisNode
         MyNewNode.SelectedImageIndex = 13
         MyNewNode.ImageIndex = 12
         'Hacemos Visible los nodos del TreeView

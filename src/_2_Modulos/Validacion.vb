@@ -106,8 +106,8 @@ Namespace _2_Modulos
                     Dim apoString() As String = Split(row("Opc_Cadena"), "-")
                     ' The first ";" group holds the month/year 0 values, one per station, in row
                     ' order. The optional second group holds the AR(2) month/year -1 values.
-                    Dim apoStrFour() As String = Split(apoString(0), ";")
-                    Dim apoStr() As String = Split(apoStrFour(0), ",")
+                    Dim apoStrGrupos() As String = Split(apoString(0), ";")
+                    Dim apoStr() As String = Split(apoStrGrupos(0), ",")
                     For i = 0 To apoStr.Length - 1
                         ' This requires Validacion_Load to have run, so that _apotable already has
                         ' one row per station in the same VectNames order used when the values
@@ -118,8 +118,8 @@ Namespace _2_Modulos
                     ' A second group exists only when at least one month/year -1 value was saved.
                     ' If every column-2 cell was empty, BT_Next trims both ";" and only one group
                     ' remains.
-                    If apoStrFour.Length = 2 Then
-                        Dim apoStrAux() As String = Split(apoStrFour(1), ",")
+                    If apoStrGrupos.Length = 2 Then
+                        Dim apoStrAux() As String = Split(apoStrGrupos(1), ",")
                         Dim contapoAux As Integer = 0
                         For i = 0 To Me.DG_caudales.Rows.Count - 1
                             If Me._vectAuz IsNot Nothing Then
@@ -1175,16 +1175,16 @@ Namespace _2_Modulos
             Dim apoNodo As TreeNode = Form1.TreeView1.SelectedNode
             ' All generator inputs are written to the selected node's folder. The new results node
             ' is registered with this same folder.
-            Dim aponodoDirUmbrales As String = MyControlGlobal.DiccionarioRutas.Item(apoNodo.Tag)
+            Dim rutaNodo As String = MyControlGlobal.DiccionarioRutas.Item(apoNodo.Tag)
 
             ' The folder may not exist yet for a new node, and the writers below need it.
-            If Not IO.Directory.Exists(aponodoDirUmbrales) Then
-                System.IO.Directory.CreateDirectory(aponodoDirUmbrales)
+            If Not IO.Directory.Exists(rutaNodo) Then
+                System.IO.Directory.CreateDirectory(rutaNodo)
             End If
             ' If any of these small input files cannot be written, the click ends here, before the
             ' generator is run or a results node is created.
             Try
-                Using sw As New IO.StreamWriter(IO.Path.Combine(aponodoDirUmbrales, "mash.dat"), False, System.Text.Encoding.Default)
+                Using sw As New IO.StreamWriter(IO.Path.Combine(rutaNodo, "mash.dat"), False, System.Text.Encoding.Default)
                     sw.WriteLine("05")
                     sw.Close()
                 End Using
@@ -1192,7 +1192,7 @@ Namespace _2_Modulos
                 Exit Sub
             End Try
             Try
-                Using sw As New IO.StreamWriter(IO.Path.Combine(aponodoDirUmbrales, "Moa.dat"), False, System.Text.Encoding.Default)
+                Using sw As New IO.StreamWriter(IO.Path.Combine(rutaNodo, "Moa.dat"), False, System.Text.Encoding.Default)
                     If Me.Escala = "desag" Then
                         sw.WriteLine("s")
                     Else
@@ -1210,21 +1210,21 @@ Namespace _2_Modulos
                 Exit Sub
             End Try
             ' The thresholds come from the ancestor seven levels above the selected node.
-            Dim apoSFMas() As String = Split(MyControlGlobal.BdMash.StConsultaBd("SELECT  MW_Esquema.Opc_Cadena FROM MW_Esquema WHERE MW_Esquema.Id_nodo = '" & apoNodo.Parent.Parent.Parent.Parent.Parent.Parent.Parent.Tag.ToString() & "'", False), ",")
+            Dim apoUmbrales() As String = Split(MyControlGlobal.BdMash.StConsultaBd("SELECT  MW_Esquema.Opc_Cadena FROM MW_Esquema WHERE MW_Esquema.Id_nodo = '" & apoNodo.Parent.Parent.Parent.Parent.Parent.Parent.Parent.Tag.ToString() & "'", False), ",")
             Try
-                Using sw As New IO.StreamWriter(IO.Path.Combine(aponodoDirUmbrales, "umbrales.dat"), False, System.Text.Encoding.Default)
+                Using sw As New IO.StreamWriter(IO.Path.Combine(rutaNodo, "umbrales.dat"), False, System.Text.Encoding.Default)
                     sw.WriteLine("NÚMERO DE UMBRALES")
                     ' Splitting an empty Opc_Cadena yields one empty element, so an empty first
                     ' element means no thresholds and the count is written as 0.
-                    If Not apoSFMas(0) = "" Then
-                        sw.WriteLine(apoSFMas.Length)
+                    If Not apoUmbrales(0) = "" Then
+                        sw.WriteLine(apoUmbrales.Length)
                     Else
                         sw.WriteLine(0)
                     End If
                     sw.WriteLine("UMBRALES COMO FRACCIÓN DEL CAUDAL MEDIO")
-                    If Not apoSFMas(0) = "" Then
-                        For i = 0 To apoSFMas.Length - 1
-                            sw.WriteLine(apoSFMas(i))
+                    If Not apoUmbrales(0) = "" Then
+                        For i = 0 To apoUmbrales.Length - 1
+                            sw.WriteLine(apoUmbrales(i))
                         Next i
                     End If
                     sw.Close()
@@ -1234,25 +1234,25 @@ Namespace _2_Modulos
             End Try
 
             'creacion datos generales datos.dat y moas.dat
-            If Not CreaDatGenDat(IO.Path.Combine(aponodoDirUmbrales, "Datgen.dat")) Then
+            If Not CreaDatGenDat(IO.Path.Combine(rutaNodo, "Datgen.dat")) Then
                 MsgBox("No se ha podido escribir el archivo Datgen.dat.")
                 Exit Sub
             End If
             ' datsmen.dat is written only for the "desag" scale.
             If Me.Escala = "desag" Then
-                CreaDatSemDat(IO.Path.Combine(aponodoDirUmbrales, "datsmen.dat"))
+                CreaDatSemDat(IO.Path.Combine(rutaNodo, "datsmen.dat"))
             End If
 
-            If Not CrearDatosGen(IO.Path.Combine(aponodoDirUmbrales, "DatosGen.dat")) Then
+            If Not CrearDatosGen(IO.Path.Combine(rutaNodo, "DatosGen.dat")) Then
                 MsgBox("No se ha podido escribir el archivo DatosGen.dat.")
                 Exit Sub
             End If
-            CreaDatCalib(IO.Path.Combine(aponodoDirUmbrales, "DatosCalib.dat"))
+            CreaDatCalib(IO.Path.Combine(rutaNodo, "DatosCalib.dat"))
             'colocamos en current path = carpeta del estudio, para donde lanzar el programa y se creen los datos del programa
             Dim directory As String = IO.Directory.GetCurrentDirectory().ToString()
             ' mash.exe reads and writes its files relative to the current directory, so the
             ' directory is switched to the node's folder and restored after the run.
-            IO.Directory.SetCurrentDirectory(aponodoDirUmbrales)
+            IO.Directory.SetCurrentDirectory(rutaNodo)
             ' The path is wrapped in quotes because StartupPath may contain spaces. The call
             ' blocks for up to 30000 ms and the return value is not checked, so execution
             ' continues after the timeout whether or not mash.exe has finished.
@@ -1286,12 +1286,12 @@ Namespace _2_Modulos
             ' are not stored; on Load they come from caudalem.dat and from IntCorr.
             datosCaudales = datosCaudales & Me.TB_NumSeries.Text & "," & Me.TB_LongSeries.Text & "," & Me.TB_LongCalent.Text & "," & Me.TB_AnyoInicial.Text
             'determinamos si es mensual
-            Dim apoTypeMul As Integer
+            Dim apoOpcIndice As Integer
             ' Opc_Indice stores 0 for monthly scale and 1 for any other scale.
             If Me.Escala = "mensual" Then
-                apoTypeMul = 0
+                apoOpcIndice = 0
             Else
-                apoTypeMul = 1
+                apoOpcIndice = 1
             End If
             '1 creaamos nuevo control y lo metemos accediento a la variable global
             Dim newFormControl As New ResultValidacion
@@ -1306,12 +1306,12 @@ Namespace _2_Modulos
                 newFormControl.DesTemporal = 0
             End If
             newFormControl.ModeloArma = Me.ModeloArma
-            Dim apoNuevoGuide As Guid = Guid.NewGuid
+            Dim apoNuevoGuid As Guid = Guid.NewGuid
             ' The same Guid is the key in both dictionaries, the Id_nodo in the database and the
             ' Tag of the tree node. InfoDesdeBd relies on this to reconnect them.
-            MyControlGlobal.DiccionarioControles.Add(apoNuevoGuide, newFormControl)
+            MyControlGlobal.DiccionarioControles.Add(apoNuevoGuid, newFormControl)
             'creamos ruta
-            MyControlGlobal.DiccionarioRutas.Add(apoNuevoGuide, aponodoDirUmbrales)
+            MyControlGlobal.DiccionarioRutas.Add(apoNuevoGuid, rutaNodo)
             'creamos control global 
             Dim newControlGlobal As New ControlGlobal(MyControlGlobal.DiccionarioRutas, MyControlGlobal.DiccionarioControles, MyControlGlobal.BdMash)
             'lo asignamos al campo de formControl
@@ -1321,7 +1321,7 @@ Namespace _2_Modulos
             Dim consultaSql As String = "INSERT INTO MW_Esquema(Id_nodo, Id_Parent, Nivel, Opc_Indice, Opc_Cadena, Nombre_Nodo) VALUES "
             ' Single quotes in datosCaudales are doubled so the value stays inside its SQL string
             ' literal. Nivel 10 is the level InfoDesdeBd queries to rebuild these nodes.
-            consultaSql = consultaSql & "('" & apoNuevoGuide.ToString & "','" & apoNodo.Tag.ToString & "', 10, " & apoTypeMul & ", '" & datosCaudales.Replace("'", "''") & "', 'Resultados Valid. " & apoNodo.Nodes.Count + 1 & "')"
+            consultaSql = consultaSql & "('" & apoNuevoGuid.ToString & "','" & apoNodo.Tag.ToString & "', 10, " & apoOpcIndice & ", '" & datosCaudales.Replace("'", "''") & "', 'Resultados Valid. " & apoNodo.Nodes.Count + 1 & "')"
             MyControlGlobal.BdMash.InsertSql2(consultaSql)
             MyControlGlobal.BdMash.CerrarBda()
 
@@ -1331,7 +1331,7 @@ Namespace _2_Modulos
             ' and the title written into Datgen.dat and DatosGen.dat. For example, with two
             ' existing results nodes the new one is "Resultados Valid. 3".
             Dim nuevonodo As TreeNode = apoNodo.Nodes.Add("Resultados Valid. " & apoNodo.Nodes.Count + 1)
-            nuevonodo.Tag = apoNuevoGuide
+            nuevonodo.Tag = apoNuevoGuid
             nuevonodo.SelectedImageIndex = 21
             nuevonodo.ImageIndex = 20
             'seleccionamos nuevo nodo
