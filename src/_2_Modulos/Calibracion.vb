@@ -147,7 +147,7 @@ Public Class Calibracion
                 For j = 0 To CB_principales.Items.Count - 1
                     For i = 0 To VectNames.Count - 1
                         If VectNames(i) = CB_principales.Items.Item(j) Then
-                            linea += CStr((i + 1)) & vbTab
+                            linea += CStr(i + 1) & vbTab
                             Exit For
                         End If
                     Next i
@@ -156,7 +156,7 @@ Public Class Calibracion
                 ' Seeds the saved string with the principals' 1-based positions. Example:
                 ' "3<tab>5<tab>" becomes "3 5,". Group fields are appended at 479 in the same
                 ' order.
-                _auxstrin = Replace(linea.TrimEnd(CType(vbTab, Char)) & ",", vbTab, " ")
+                _auxstrin = Replace(linea.TrimEnd(ControlChars.Tab) & ",", vbTab, " ")
                 archivoDat.WriteLine("Número de grupos de desagregación")
                 archivoDat.WriteLine(CB_principales.Items.Count)
                 archivoDat.WriteLine("Número de estaciones secundarias (E.S.) por grupo - Orden de las E.S. en archivo de Aport.")
@@ -190,7 +190,7 @@ Public Class Calibracion
                     ' Line form is count then 1-based positions. Example: two secondaries at
                     ' positions 4 and 7 give "2<tab>4<tab>7<tab>".
                     archivoDat.WriteLine(CStr(cont) & vbTab & linea2)
-                    _auxstrin += Replace(linea2.TrimEnd(CType(vbTab, Char)) & ",", vbTab, " ")
+                    _auxstrin += Replace(linea2.TrimEnd(ControlChars.Tab) & ",", vbTab, " ")
                     linea2 = ""
                 Next j
                 archivoDat.Close()
@@ -518,7 +518,7 @@ sigiter:
             Exit Sub
         End Try
 
-        Dim ruta0 As String = Directory.GetCurrentDirectory().ToString
+        Dim ruta0 As String = Directory.GetCurrentDirectory()
 
         ' The engine is started in the result folder, where the .dat files were just written. The
         ' previous directory is restored afterwards.

@@ -41,17 +41,17 @@ Public Class NormalizacionAnual
                     FuncInd = RangoInd(0)
                     ' Rows are replaced by index, so this needs the "Ninguna" rows added in Load;
                     ' an index past the station count throws.
-                    If FuncInd = CStr(1) Then : LB_funciones.Items(i) = "Q^0.5"
-                    ElseIf FuncInd = CStr(2) Then : LB_funciones.Items(i) = "Ln(Q+1)"
-                    ElseIf FuncInd = CStr(3) Then : LB_funciones.Items(i) = "Ln(Ln(Q+1)+1)"
-                    ElseIf FuncInd = CStr(4) Then
+                    If FuncInd = "1" Then : LB_funciones.Items(i) = "Q^0.5"
+                    ElseIf FuncInd = "2" Then : LB_funciones.Items(i) = "Ln(Q+1)"
+                    ElseIf FuncInd = "3" Then : LB_funciones.Items(i) = "Ln(Ln(Q+1)+1)"
+                    ElseIf FuncInd = "4" Then
                         Dim SegCond As String = RangoInd(1)
                         ' Drops the closing parenthesis: "7.2:0.5)" becomes "7.2:0.5", which is
                         ' then split into a and b.
                         SegCond = SegCond.Substring(0, SegCond.Length - 1)
                         Dim Parametros() As String = Split(SegCond, ":")
                         LB_funciones.Items(i) = "(Q-a)^b" & " (a:" & Parametros(0) & " b:" & Parametros(1) & ")"
-                    ElseIf FuncInd = CStr(5) Then : LB_funciones.Items(i) = "Q"
+                    ElseIf FuncInd = "5" Then : LB_funciones.Items(i) = "Q"
                     End If
                 Next
 
@@ -167,17 +167,17 @@ Public Class NormalizacionAnual
                 Dim FuncInd As String : FuncInd = Split(LB_funciones.Items(i), " ")(0) 'primera parte del listbox: la función
                 Select Case FuncInd
                     Case "Q^0.5"
-                        FunNorm(i, 0) = 1 : Fnormales += CStr(1) & ","
+                        FunNorm(i, 0) = 1 : Fnormales += "1,"
                     Case "Ln(Q+1)"
-                        FunNorm(i, 0) = 2 : Fnormales += CStr(2) & ","
+                        FunNorm(i, 0) = 2 : Fnormales += "2,"
                     Case "Ln(Ln(Q+1)+1)"
-                        FunNorm(i, 0) = 3 : Fnormales += CStr(3) & ","
+                        FunNorm(i, 0) = 3 : Fnormales += "3,"
                     Case "(Q-a)^b"
                         ' No comma here because "(a:b)," is appended below. Three stations give
                         ' "1,4(7.2:0.5),5," before the trailing comma is trimmed.
-                        FunNorm(i, 0) = 4 : Fnormales += CStr(4)
+                        FunNorm(i, 0) = 4 : Fnormales += "4"
                     Case "Q"
-                        FunNorm(i, 0) = 5 : Fnormales += CStr(5) & ","
+                        FunNorm(i, 0) = 5 : Fnormales += "5,"
                 End Select
                 'Se guardan los parámetros "a" y "b" de la [Q-a]^b
                 If FunNorm(i, 0) = 4 Then
@@ -276,7 +276,7 @@ Public Class NormalizacionAnual
         ' mash.exe runs with the result folder as working directory, and the previous directory is
         ' restored afterwards. Shell waits at most 30000 ms; if the model is still running then,
         ' the click ends without a result.
-        Dim CurDir As String = Directory.GetCurrentDirectory.ToString
+        Dim CurDir As String = Directory.GetCurrentDirectory
 
         ' Establecer el directorio temporal
         Directory.SetCurrentDirectory(Ruta)

@@ -122,7 +122,7 @@ Public Class NormalizacionMens
         'Esto sólo afecta a la columa 1  de las funciones
         If e.ColumnIndex = 0 Then
             If e.RowIndex <> -1 Then
-                If DirectCast(DG_funciones(e.ColumnIndex, e.RowIndex), DataGridViewComboBoxCell).Value = "(Q-a)^b" Then
+                If DG_funciones(e.ColumnIndex, e.RowIndex).Value = "(Q-a)^b" Then
                     DG_funciones.Rows(e.RowIndex).Cells(1).ReadOnly = False
                     DG_funciones.Rows(e.RowIndex).Cells(2).ReadOnly = False
                     DG_funciones.Rows(e.RowIndex).Cells(1).Style.BackColor = Color.White
@@ -208,8 +208,8 @@ Public Class NormalizacionMens
         Next
 
         'Añadimos un mensaje que indique que se esta procesando la información
-        BT_Asignar.Text = String.Format("Procesando...")
-        BT_Next.Text = String.Format("Procesando...")
+        BT_Asignar.Text = "Procesando..."
+        BT_Next.Text = "Procesando..."
         BT_Asignar.Enabled = False
         BT_Next.Enabled = False
 
@@ -288,9 +288,9 @@ Public Class NormalizacionMens
         Next
 
         'Añadimos un mensaje que indique que no esta procesando la información
-        BT_Asignar.Text = String.Format("Asignar Función")
+        BT_Asignar.Text = "Asignar Función"
         BT_Asignar.Enabled = True
-        BT_Next.Text = String.Format("Calcular Series Normalizadas")
+        BT_Next.Text = "Calcular Series Normalizadas"
         BT_Next.Enabled = True
 
     End Sub
@@ -400,7 +400,7 @@ Public Class NormalizacionMens
         Dim RutaActual As String
         ' mash.exe is started with Ruta as the current directory, so the previous directory is
         ' saved here and restored right after the run.
-        RutaActual = Directory.GetCurrentDirectory().ToString
+        RutaActual = Directory.GetCurrentDirectory()
 
         'Establecemos la ruta para ejecutar mash
         Directory.SetCurrentDirectory(Ruta)

@@ -137,7 +137,7 @@ Public Class OpModelacion
         End Try
 
         'Lanzar MASH
-        Dim PathActual As String = System.IO.Directory.GetCurrentDirectory().ToString
+        Dim PathActual As String = System.IO.Directory.GetCurrentDirectory()
 
         Try
             ' The engine works in its current directory, so the output folder is made current for

@@ -27,7 +27,7 @@ Public Class ResultEstadisticos
 
         Select Case Escala
             Case "mensual"
-                LB_Titulo.Text = String.Format("Resultados del análisis estadístico mensual")
+                LB_Titulo.Text = "Resultados del análisis estadístico mensual"
                 Informe("Estadísticos de las series mensuales", "Estqmhis.res")
                 Informe("Correlogramas de las series mensuales", "Atcqmhis.res")
                 Informe("Matrices de correlación cruzada de las series mensuales", "Ccrqmhis.res")
@@ -36,7 +36,7 @@ Public Class ResultEstadisticos
                     Informe("Análisis de almacenamiento de las series mensuales", "Almqmhis.res")
                 End If
             Case Else
-                LB_Titulo.Text = String.Format("Resultados del análisis estadístico anual")
+                LB_Titulo.Text = "Resultados del análisis estadístico anual"
                 Informe("Estadísticos de las series anuales", "Estqahis.res")
                 Informe("Correlogramas de las series anuales", "Atcqahis.res")
                 Informe("Matrices de correlación cruzada de las series anuales", "Ccrqahis.res")

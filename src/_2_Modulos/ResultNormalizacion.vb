@@ -23,12 +23,12 @@ Public Class ResultNormalizacion
 
         Select Case Escala
             Case "mensual"
-                LB_Titulo.Text = String.Format("Resultados de la normalización mensual")
+                LB_Titulo.Text = "Resultados de la normalización mensual"
                 Informe("Funciones de normalización y test de normalidad", "Estqnorm.res")
                 Informe("Medias y desviaciones típicas mensuales de las series normalizadas", "MDTNORMN.$$$")
                 Informe("Series mensuales normalizadas", "QNOR-MN.$$$")
             Case Else
-                LB_Titulo.Text = String.Format("Resultados de la normalización anual")
+                LB_Titulo.Text = "Resultados de la normalización anual"
                 Informe("Funciones de normalización y estadísticos de las series normalizadas", "Estadqan.res")
                 Informe("Medias y desviaciones típicas de las series normalizadas", "MDTNORAN.$$$")
                 Informe("Series anuales normalizadas", "QNOR-AN.$$$")

@@ -27,7 +27,7 @@ Public Class ResultTipificacion
 
         Select Case Escala
             Case "mensual"
-                LB_Titulo.Text = String.Format("Resultados de la tipificación mensual")
+                LB_Titulo.Text = "Resultados de la tipificación mensual"
                 Informe("Correlogramas y matrices de correlación cruzada de las series tipificadas", "Atctipmn.res")
                 Informe("Series mensuales tipificadas", "QTIP-MN.$$$")
                 If Fourier Then
@@ -35,7 +35,7 @@ Public Class ResultTipificacion
                     Informe("Medias y desviaciones típicas ajustadas por Fourier", "MDYDTFOU.$$$")
                 End If
             Case Else
-                LB_Titulo.Text = String.Format("Resultados de la tipificación anual")
+                LB_Titulo.Text = "Resultados de la tipificación anual"
                 Informe("Correlogramas y matrices de correlación cruzada de las series tipificadas", "Atctipan.res")
                 Informe("Series anuales tipificadas", "QTIP-AN.$$$")
         End Select

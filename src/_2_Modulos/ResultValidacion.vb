@@ -52,7 +52,7 @@ Public Class ResultValidacion
                 ' DesEspacial = 1 selects the list split into EP and ES stations; any other value
                 ' gives the single-station list.
                 If DesEspacial = 1 Then
-                    LB_Titulo.Text = String.Format("Resultados de la validación mensual - Modelación ARMA más Lane espacial")
+                    LB_Titulo.Text = "Resultados de la validación mensual - Modelación ARMA más Lane espacial"
                     ComboBox1.Items.Add("Series mensuales generadas en las estaciones principales (EP)")
                     ComboBox1.Items.Add("Series mensuales generadas en las estaciones secundarias (ES)")
                     ComboBox1.Items.Add("Estadísticos de las series sintéticas de las EP")
@@ -66,7 +66,7 @@ Public Class ResultValidacion
                     ComboBox1.Items.Add("Matrices medias de correlación cruzada de las series de las EP")
                     ComboBox1.Items.Add("Matrices medias de correlación cruzada de las series de las ES")
                 Else
-                    LB_Titulo.Text = String.Format("Resultados de la validación mensual - Modelación ARMA")
+                    LB_Titulo.Text = "Resultados de la validación mensual - Modelación ARMA"
                     ComboBox1.Items.Add("Series de aportaciones mensuales sintéticas")
                     ComboBox1.Items.Add("Estadísticos de todas las series mensuales generadas")
                     ComboBox1.Items.Add("Estadísticos medios de las series mensuales generadas")
@@ -80,7 +80,7 @@ Public Class ResultValidacion
                 End If
             Case "anual"
                 If DesEspacial = 1 Then
-                    LB_Titulo.Text = String.Format("Resultados de la validación anual - Modelación ARMA más Lane espacial")
+                    LB_Titulo.Text = "Resultados de la validación anual - Modelación ARMA más Lane espacial"
                     ComboBox1.Items.Add("Series anuales generadas en las todas las estaciones")
                     ComboBox1.Items.Add("Estadísticos de las series sintéticas de las EP")
                     ComboBox1.Items.Add("Estadísticos de las series sintéticas de las ES")
@@ -89,7 +89,7 @@ Public Class ResultValidacion
                     ComboBox1.Items.Add("Matrices medias de correlación cruzada de las series de las EP")
                     ComboBox1.Items.Add("Matrices medias de correlación cruzada de las series de las ES")
                 Else
-                    LB_Titulo.Text = String.Format("Resultados de la validación anual - Modelación ARMA")
+                    LB_Titulo.Text = "Resultados de la validación anual - Modelación ARMA"
                     ComboBox1.Items.Add("Series de aportaciones anuales generadas")
                     ComboBox1.Items.Add("Estadísticos de las series anuales generadas y sus valores medios")
                     ComboBox1.Items.Add("Estadísticos medios de las sequías anuales")
@@ -99,7 +99,7 @@ Public Class ResultValidacion
                     ComboBox1.Items.Add("Cantidad de caudales sintéticos negativos anulados")
                 End If
             Case "desag"
-                LB_Titulo.Text = String.Format("Resultados de la validación - Modelación por desagregación temporal")
+                LB_Titulo.Text = "Resultados de la validación - Modelación por desagregación temporal"
                 ComboBox1.Items.Add("Series mensuales generadas por desagregación temporal")
                 ComboBox1.Items.Add("Estadísticos de todas las series mensuales sintéticas")
                 ComboBox1.Items.Add("Estadísticos medios de las series mensuales sintéticas")

@@ -387,7 +387,7 @@ Public Class SeleccionSeries
                 For i As Integer = 0 To CountSeries - 1
                     textFechas &= Chr(34) & CLB_Series.Items(check(i)) & Chr(34) & vbTab
                 Next
-                textFechas = textFechas.TrimEnd(CType(vbTab, Char))
+                textFechas = textFechas.TrimEnd(ControlChars.Tab)
 
                 sw_aport.WriteLine(textFechas)
 
@@ -399,7 +399,7 @@ Public Class SeleccionSeries
                         ' column k+2. Selecting series 0 and 2 writes columns 2 and 4.
                         line &= CStr(Me._matrixAll(check(j) + 2, i)) & vbTab
                     Next
-                    line = line.TrimEnd(CType(vbTab, Char))
+                    line = line.TrimEnd(ControlChars.Tab)
 
                     sw_aport.WriteLine(line)
                 Next

@@ -99,9 +99,9 @@ Public Class Tipificacion
         ' Annual series have no Fourier option, and the lag unit label follows the scale.
         If Escala <> "mensual" Then
             Me.GroupBox1.Enabled = False
-            Me.Label3.Text = String.Format("años")
+            Me.Label3.Text = "años"
         Else
-            Me.Label3.Text = String.Format("meses")
+            Me.Label3.Text = "meses"
         End If
 
     End Sub
@@ -193,7 +193,7 @@ Public Class Tipificacion
             System.IO.File.Copy(Path.Combine(MyControlGlobal.DiccionarioRutas(Nodo_Seleccionado.Parent.Tag), "QNOR-MN.$$$"), Path.Combine(RutaDescargada, "QNOR-MN.$$$"), True)
 
             'Efectuamos el Calculo
-            Dim ActualPath As String = System.IO.Directory.GetCurrentDirectory().ToString()
+            Dim ActualPath As String = System.IO.Directory.GetCurrentDirectory()
             ' mash.exe is started with the result folder as current directory, and the previous
             ' directory is restored afterwards.
             System.IO.Directory.SetCurrentDirectory(RutaDescargada)
@@ -222,7 +222,7 @@ Public Class Tipificacion
             System.IO.File.Copy(Path.Combine(MyControlGlobal.DiccionarioRutas(Nodo_Seleccionado.Parent.Tag), "QNOR-AN.$$$"), Path.Combine(RutaDescargada, "QNOR-AN.$$$"), True)
 
             'Efectuamos el Calculo
-            Dim ActualPath As String = System.IO.Directory.GetCurrentDirectory().ToString()
+            Dim ActualPath As String = System.IO.Directory.GetCurrentDirectory()
             System.IO.Directory.SetCurrentDirectory(RutaDescargada)
             Dim IdMash As Integer = Shell("""" & Application.StartupPath & "\mash.exe""", AppWinStyle.Hide, True, 30000)
             System.IO.Directory.SetCurrentDirectory(ActualPath)
@@ -255,16 +255,16 @@ Public Class Tipificacion
                 Tipificar.Fourier = True
                 ' This flag is the one InfoDesdeBd reads back: 0 leaves Fourier checked, 1 selects
                 ' sample statistics.
-                Cadena = CStr(0)
+                Cadena = "0"
             Else
                 Tipificar.Fourier = False
-                Cadena = CStr(1)
+                Cadena = "1"
             End If
         Else
             Tipificar.Escala = "anual"
             ind = 1
             Tipificar.Fourier = False
-            Cadena = CStr(0)
+            Cadena = "0"
         End If
 
         'Primero obtenemos un Guid que nos servirá para la BdInterna

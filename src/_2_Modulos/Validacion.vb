@@ -149,10 +149,10 @@ Namespace _2_Modulos
                     ' The four numbers follow the order BT_Next writes them: series count, series
                     ' length, warm-up length and initial year.
                     Dim apoNumSer() As String = Split(apoString(2), ",")
-                    Me.TB_NumSeries.Text = CStr(apoNumSer(0))
-                    Me.TB_LongSeries.Text = CStr(apoNumSer(1))
-                    Me.TB_LongCalent.Text = CStr(apoNumSer(2))
-                    Me.TB_AnyoInicial.Text = CStr(apoNumSer(3))
+                    Me.TB_NumSeries.Text = apoNumSer(0)
+                    Me.TB_LongSeries.Text = apoNumSer(1)
+                    Me.TB_LongCalent.Text = apoNumSer(2)
+                    Me.TB_AnyoInicial.Text = apoNumSer(3)
 
                     '1 creaamos nuevo control y lo metemos accediento a la variable global
                     Dim newFormControl As New ResultValidacion
@@ -959,7 +959,6 @@ Namespace _2_Modulos
         ''' missing, _estadisticos is reset to empty strings and _informaEsta is left unchanged.
         ''' </summary>
         Public Sub LecturaEstad(ByVal archivo As String)
-            Dim apo(11, Me.VectNames.Length - 1) As String
             Me._estadisticos = New String(11, Me.VectNames.Length - 1) {}
             If IO.File.Exists(archivo) Then
                 If Escala = "mensual" Then
@@ -971,8 +970,7 @@ Namespace _2_Modulos
                             ' then twelve monthly lines. The index 2*(i+1) + j + 12*i reduces to
                             ' 14*i + 2 + j. For example, station 0 reads split elements 2 to 13
                             ' and station 1 reads elements 16 to 27.
-                            apo(j, i) = apoSplit(2 * (i + 1) + j + (i * 12))
-                            Me._estadisticos(j, i) = apo(j, i)
+                            Me._estadisticos(j, i) = apoSplit(2 * (i + 1) + j + (i * 12))
                         Next
                     Next
                 Else
@@ -986,7 +984,7 @@ Namespace _2_Modulos
                     For i = ConLec To ConLec + Me.VectNames.Length - 1
                         ' Subtracting the same offset maps the file index back to a 0-based
                         ' station index, so _informaEsta keeps the VectNames order.
-                        Me._informaEsta(i - (3 + Me.VectNames.Length + 4)) = apoSplit(i)
+                        Me._informaEsta(i - ConLec) = apoSplit(i)
                     Next i
                 End If
             End If
@@ -999,7 +997,6 @@ Namespace _2_Modulos
         Public Sub LecturaFourier(ByVal ruta As String)
             If IO.File.Exists(ruta) Then
                 ruta = My.Computer.FileSystem.ReadAllText(ruta, System.Text.Encoding.Default)
-                Dim apo(11, Me.VectNames.Length - 1) As String
                 Me._estadisticos = New String(11, Me.VectNames.Length - 1) {}
                 Dim apoSplit() As String = Split(ruta, vbCrLf)
                 For i = 0 To Me.VectNames.Length - 1
@@ -1007,8 +1004,7 @@ Namespace _2_Modulos
                         ' MDYDTFOU.$$$ uses the same 14-line blocks as LecturaEstad, shifted down
                         ' one line, so the index is 14*i + 3 + j. For example, station 0 reads
                         ' elements 3 to 14 and station 1 reads elements 17 to 28.
-                        apo(j, i) = apoSplit(2 * (i + 1) + j + (i * 12) + 1)
-                        Me._estadisticos(j, i) = apo(j, i)
+                        Me._estadisticos(j, i) = apoSplit(2 * (i + 1) + j + (i * 12) + 1)
                     Next
                 Next
             End If
@@ -1031,25 +1027,25 @@ Namespace _2_Modulos
             Me.DG_caudales.DataSource = Me._apotable
             Me.DG_caudales.Columns(0).ReadOnly = True
             Me.DG_caudales.RowHeadersVisible = False
-            Me.DG_caudales.Columns(0).HeaderText = String.Format("Nombre")
+            Me.DG_caudales.Columns(0).HeaderText = "Nombre"
             Select Case Me.Escala
                 Case "mensual"
                     Select Case Me.ModeloArma
                         Case 1
-                            Me.DG_caudales.Columns(1).HeaderText = String.Format("mes 0, AR(1)")
+                            Me.DG_caudales.Columns(1).HeaderText = "mes 0, AR(1)"
                         Case 2
-                            Me.DG_caudales.Columns(1).HeaderText = String.Format("mes 0, AR(2)")
+                            Me.DG_caudales.Columns(1).HeaderText = "mes 0, AR(2)"
                         Case 3
-                            Me.DG_caudales.Columns(1).HeaderText = String.Format("mes 0, ARMA(1,1)")
+                            Me.DG_caudales.Columns(1).HeaderText = "mes 0, ARMA(1,1)"
                     End Select
                 Case Else
                     Select Case Me.ModeloArma
                         Case 1
-                            Me.DG_caudales.Columns(1).HeaderText = String.Format("año 0, AR(1)")
+                            Me.DG_caudales.Columns(1).HeaderText = "año 0, AR(1)"
                         Case 2
-                            Me.DG_caudales.Columns(1).HeaderText = String.Format("año 0, AR(2)")
+                            Me.DG_caudales.Columns(1).HeaderText = "año 0, AR(2)"
                         Case 3
-                            Me.DG_caudales.Columns(1).HeaderText = String.Format("año 0, ARMA(1,1)")
+                            Me.DG_caudales.Columns(1).HeaderText = "año 0, ARMA(1,1)"
                     End Select
             End Select
 
@@ -1057,9 +1053,9 @@ Namespace _2_Modulos
             ' need a month/year -1 value; the others are locked once _vectAuz is known.
             If Me.ModeloArma = 2 Then
                 If Me.Escala = "mensual" Then
-                    Me.DG_caudales.Columns(2).HeaderText = String.Format("mes -1, AR(2)")
+                    Me.DG_caudales.Columns(2).HeaderText = "mes -1, AR(2)"
                 Else
-                    Me.DG_caudales.Columns(2).HeaderText = String.Format("año -1, AR(2)")
+                    Me.DG_caudales.Columns(2).HeaderText = "año -1, AR(2)"
                 End If
 
                 Me.DG_caudales.Columns(2).DefaultCellStyle.BackColor = Color.LightGray
@@ -1249,7 +1245,7 @@ Namespace _2_Modulos
             End If
             CreaDatCalib(IO.Path.Combine(rutaNodo, "DatosCalib.dat"))
             'colocamos en current path = carpeta del estudio, para donde lanzar el programa y se creen los datos del programa
-            Dim directory As String = IO.Directory.GetCurrentDirectory().ToString()
+            Dim directory As String = IO.Directory.GetCurrentDirectory()
             ' mash.exe reads and writes its files relative to the current directory, so the
             ' directory is switched to the node's folder and restored after the run.
             IO.Directory.SetCurrentDirectory(rutaNodo)
