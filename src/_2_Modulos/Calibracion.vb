@@ -525,7 +525,7 @@ sigiter:
         Directory.SetCurrentDirectory(ruta)
         ' Waits at most 30000 ms. After a timeout execution continues while the engine may still
         ' be running.
-        Shell(Chr(34) & Application.StartupPath & "\mash.exe" & Chr(34), AppWinStyle.MinimizedFocus, True, 30000)
+        Shell(ControlChars.Quote & Application.StartupPath & "\mash.exe" & ControlChars.Quote, AppWinStyle.MinimizedFocus, True, 30000)
         Directory.SetCurrentDirectory(ruta0)
         '------------------------
         Dim control As New ResultCalibracion With {.VectNames = VectNames, .Parent = Form1.SplitContainer1.Panel2,

@@ -57,8 +57,8 @@ Public Class ControlGlobal
                 xlWorkSht.Activate()
 
                 Macro = "sub MiMacro()" & vbCr &
-                        "With ActiveSheet.QueryTables.Add(Connection:= " & Chr(34) & "TEXT;" & IO.Path.Combine(ruta, vectorArchivos(i)) & Chr(34) & ", Destination:=Range(" & Chr(34) & "$A$1" & Chr(34) & "))" & vbCr &
-                        ".Name = " & Chr(34) & "tabla" & i & Chr(34) & vbCr &
+                        "With ActiveSheet.QueryTables.Add(Connection:= " & ControlChars.Quote & "TEXT;" & IO.Path.Combine(ruta, vectorArchivos(i)) & ControlChars.Quote & ", Destination:=Range(" & ControlChars.Quote & "$A$1" & ControlChars.Quote & "))" & vbCr &
+                        ".Name = " & ControlChars.Quote & "tabla" & i & ControlChars.Quote & vbCr &
                         ".FieldNames = True" & vbCr &
                         ".RowNumbers = False" & vbCr &
                         ".FillAdjacentFormulas = False" & vbCr &

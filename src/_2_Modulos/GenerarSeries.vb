@@ -32,9 +32,9 @@ Public Class GenerarSeries
                     Case "anual"
                         ' Annual scale writes four fields with no month: series count, year,
                         ' length, warm-up. With the annual defaults that is "10 2000 4 1".
-                        writer.WriteLine(TB_NumSeries.Text & Chr(9) & TB_Anyo.Text & Chr(9) & TB_LonSeries.Text & Chr(9) & TB_LongCalen.Text)
+                        writer.WriteLine(TB_NumSeries.Text & vbTab & TB_Anyo.Text & vbTab & TB_LonSeries.Text & vbTab & TB_LongCalen.Text)
                     Case Else
-                        writer.WriteLine(TB_NumSeries.Text & Chr(9) & TB_Anyo.Text & Chr(9) & TB_mes.Text & Chr(9) & TB_LonSeries.Text & Chr(9) & TB_LongCalen.Text)
+                        writer.WriteLine(TB_NumSeries.Text & vbTab & TB_Anyo.Text & vbTab & TB_mes.Text & vbTab & TB_LonSeries.Text & vbTab & TB_LongCalen.Text)
                 End Select
 
                 ' AR(1) and ARMA(1,1) write one value per row, and AR(2) writes two. Item(2)
@@ -47,7 +47,7 @@ Public Class GenerarSeries
                         Next
                     Case 2
                         For m = 0 To _apotable.Rows.Count - 1
-                            writer.WriteLine(_apotable.Rows(m).Item(1) & Chr(9) & _apotable.Rows(m).Item(2)) 'Todos los meses/años el mismo
+                            writer.WriteLine(_apotable.Rows(m).Item(1) & vbTab & _apotable.Rows(m).Item(2)) 'Todos los meses/años el mismo
                         Next
                     Case 3
                         For m = 0 To _apotable.Rows.Count - 1

@@ -353,16 +353,16 @@ Public Class NormalizacionMens
                 Archivo.WriteLine("5)  X=Q (No se hace normalización)")
                 Archivo.WriteLine("*************************************************************")
                 'Para las funciones de normalización
-                Archivo.WriteLine("ESTACIÓN" & Chr(9) & "FN.OCT" & Chr(9) & "FN.NOV" & Chr(9) & "FN.DIC" & Chr(9) & "FN.ENE" & Chr(9) & "FN.FEB" & Chr(9) & "FN.MAR" & Chr(9) & "FN.ABR" & Chr(9) & "FN.MAY" & Chr(9) & "FN.JUN" & Chr(9) & "FN.JUL" & Chr(9) & "FN.AGO" & Chr(9) & "FN.SEP")
+                Archivo.WriteLine("ESTACIÓN" & vbTab & "FN.OCT" & vbTab & "FN.NOV" & vbTab & "FN.DIC" & vbTab & "FN.ENE" & vbTab & "FN.FEB" & vbTab & "FN.MAR" & vbTab & "FN.ABR" & vbTab & "FN.MAY" & vbTab & "FN.JUN" & vbTab & "FN.JUL" & vbTab & "FN.AGO" & vbTab & "FN.SEP")
                 Dim linea As String
                 Dim SelectRowBd As DataRow()
                 ' Each station line gets one tab-separated value per row returned by Select, in
                 ' the order Select returns them. A station with fewer rows gives a shorter line.
                 For i = 0 To VectNames.Length - 1
-                    linea = "" & Chr(34) & VectNames(i) & Chr(34) & Chr(9)
+                    linea = ControlChars.Quote & VectNames(i) & ControlChars.Quote & vbTab
                     SelectRowBd = Data_Table.Select("Estacion=" & i)
                     For j = 0 To SelectRowBd.Length - 1
-                        linea = linea & SelectRowBd(j).Item(3) & Chr(9)
+                        linea = linea & SelectRowBd(j).Item(3) & vbTab
                     Next
                     Archivo.WriteLine(linea)
                 Next
@@ -370,22 +370,22 @@ Public Class NormalizacionMens
                 'Para los parametros a y b
                 Archivo.WriteLine("PARÁMETROS a Y b DE LA NORMALIZACIÓN POTENCIAL (4)")
                 Archivo.WriteLine("a")
-                Archivo.WriteLine("ESTACIÓN" & Chr(9) & "OCT" & Chr(9) & "NOV" & Chr(9) & "DIC" & Chr(9) & "ENE" & Chr(9) & "FEB" & Chr(9) & "MAR" & Chr(9) & "ABR" & Chr(9) & "MAY" & Chr(9) & "JUN" & Chr(9) & "JUL" & Chr(9) & "AGO" & Chr(9) & "SEP")
+                Archivo.WriteLine("ESTACIÓN" & vbTab & "OCT" & vbTab & "NOV" & vbTab & "DIC" & vbTab & "ENE" & vbTab & "FEB" & vbTab & "MAR" & vbTab & "ABR" & vbTab & "MAY" & vbTab & "JUN" & vbTab & "JUL" & vbTab & "AGO" & vbTab & "SEP")
                 For i = 0 To VectNames.Length - 1
-                    linea = "" & Chr(34) & VectNames(i) & Chr(34) & Chr(9)
+                    linea = ControlChars.Quote & VectNames(i) & ControlChars.Quote & vbTab
                     SelectRowBd = Data_Table.Select("Estacion=" & i)
                     For j = 0 To SelectRowBd.Length - 1
-                        linea = linea & SelectRowBd(j).Item(4) & Chr(9)
+                        linea = linea & SelectRowBd(j).Item(4) & vbTab
                     Next
                     Archivo.WriteLine(linea)
                 Next
                 Archivo.WriteLine("b")
-                Archivo.WriteLine("ESTACIÓN" & Chr(9) & "OCT" & Chr(9) & "NOV" & Chr(9) & "DIC" & Chr(9) & "ENE" & Chr(9) & "FEB" & Chr(9) & "MAR" & Chr(9) & "ABR" & Chr(9) & "MAY" & Chr(9) & "JUN" & Chr(9) & "JUL" & Chr(9) & "AGO" & Chr(9) & "SEP")
+                Archivo.WriteLine("ESTACIÓN" & vbTab & "OCT" & vbTab & "NOV" & vbTab & "DIC" & vbTab & "ENE" & vbTab & "FEB" & vbTab & "MAR" & vbTab & "ABR" & vbTab & "MAY" & vbTab & "JUN" & vbTab & "JUL" & vbTab & "AGO" & vbTab & "SEP")
                 For i = 0 To VectNames.Length - 1
-                    linea = "" & Chr(34) & VectNames(i) & Chr(34) & Chr(9)
+                    linea = ControlChars.Quote & VectNames(i) & ControlChars.Quote & vbTab
                     SelectRowBd = Data_Table.Select("Estacion=" & i)
                     For j = 0 To SelectRowBd.Length - 1
-                        linea = linea & SelectRowBd(j).Item(5) & Chr(9)
+                        linea = linea & SelectRowBd(j).Item(5) & vbTab
                     Next
                     Archivo.WriteLine(linea)
                 Next
@@ -406,7 +406,7 @@ Public Class NormalizacionMens
         Directory.SetCurrentDirectory(Ruta)
 
         'Ejecutamos mash
-        Shell(Chr(34) & Application.StartupPath & "\mash.exe" & Chr(34), AppWinStyle.Hide, True, 30000)
+        Shell(ControlChars.Quote & Application.StartupPath & "\mash.exe" & ControlChars.Quote, AppWinStyle.Hide, True, 30000)
 
         'Rescatamos el pap handle
         Directory.SetCurrentDirectory(RutaActual)

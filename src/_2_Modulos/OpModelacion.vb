@@ -145,7 +145,7 @@ Public Class OpModelacion
             IO.Directory.SetCurrentDirectory(RutaSalida)
             ' Waits at most 30000 ms. If that time runs out, Shell returns the id of the engine,
             ' which may still be running, and the click ends without a result.
-            Dim IdMash As Integer = Shell(Chr(34) & Application.StartupPath & "\mash.exe" & Chr(34), AppWinStyle.Hide, True, 30000)
+            Dim IdMash As Integer = Shell(ControlChars.Quote & Application.StartupPath & "\mash.exe" & ControlChars.Quote, AppWinStyle.Hide, True, 30000)
             IO.Directory.SetCurrentDirectory(PathActual)
             If IdMash <> 0 Then
                 MsgBox("El programa de cálculo MASH.EXE no ha terminado en 30 segundos.")
@@ -208,9 +208,9 @@ Public Class OpModelacion
                     For k As Integer = 0 To 3
                         Fichero.WriteLine(VectFiletxt(k))
                     Next
-                    Dim Linea As String = Chr(34) & "AÑO" & Chr(34) & ","
+                    Dim Linea As String = ControlChars.Quote & "AÑO" & ControlChars.Quote & ","
                     For k As Integer = 0 To VectNames.Length - 1
-                        Linea += vbTab & Chr(34) & VectNames(k) & Chr(34) & ","
+                        Linea += vbTab & ControlChars.Quote & VectNames(k) & ControlChars.Quote & ","
                     Next
                     Fichero.WriteLine(Linea)
                     For i As Integer = 0 To VValorMat.GetLength(1) - 1

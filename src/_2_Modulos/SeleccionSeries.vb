@@ -194,12 +194,12 @@ Public Class SeleccionSeries
         Dim nombresSeries() As String
 
         ReDim nombresSeries(0)
-        Dim vFechas() As Object = Split(textFechas, CStr(Chr(34)))
+        Dim vFechas() As Object = Split(textFechas, ControlChars.Quote)
         If vFechas.Length = 1 Then
             vFechas = Split(textFechas, vbTab)
             ' The first two header fields are kept, quoted, in _textFechas for the header that
             ' BT_Next_Click writes. The remaining fields are the series names.
-            _textFechas = Chr(34) & vFechas(0) & Chr(34) & vbTab & Chr(34) & vFechas(1) & Chr(34)
+            _textFechas = ControlChars.Quote & vFechas(0) & ControlChars.Quote & vbTab & ControlChars.Quote & vFechas(1) & ControlChars.Quote
             For i As Integer = 2 To vFechas.Length - 1
                 nombresSeries(i - 2) = CStr(vFechas(i))
                 ReDim Preserve nombresSeries(nombresSeries.Length)
@@ -208,7 +208,7 @@ Public Class SeleccionSeries
             ' unfilled slot, which this drops. With no series names the result is an empty array.
             ReDim Preserve nombresSeries(nombresSeries.Length - 2)
         Else
-            _textFechas = Chr(34) & vFechas(1) & Chr(34) & vbTab & Chr(34) & vFechas(3) & Chr(34)
+            _textFechas = ControlChars.Quote & vFechas(1) & ControlChars.Quote & vbTab & ControlChars.Quote & vFechas(3) & ControlChars.Quote
             ' In the quoted form, splitting on the quote character leaves the names at odd
             ' indexes. For "A"<tab>"B"<tab>"S1"<tab>"S2" the parts are "", A, tab, B, tab, S1,
             ' tab, S2, "" (9 parts), so i runs from 0 to 9/2-3.5 = 1 and picks parts 5 and 7.
@@ -385,7 +385,7 @@ Public Class SeleccionSeries
 
                 Dim textFechas As String = Me._textFechas & vbTab
                 For i As Integer = 0 To CountSeries - 1
-                    textFechas &= Chr(34) & CLB_Series.Items(check(i)) & Chr(34) & vbTab
+                    textFechas &= ControlChars.Quote & CLB_Series.Items(check(i)) & ControlChars.Quote & vbTab
                 Next
                 textFechas = textFechas.TrimEnd(ControlChars.Tab)
 
