@@ -23,7 +23,7 @@ Public Class Calibracion
     Private _vectNamesMod() As String
     Private ReadOnly _infotable As New DataTable
     ''' <summary>
-    ''' Starts as one space so the Remove at 814 always has a character to drop when
+    ''' Starts as one space so the Remove in BT_Next_Click always has a character to drop when
     ''' EscrituraDglanes has not run.
     ''' </summary>
     Private _auxstrin As String = " "
@@ -98,7 +98,7 @@ Public Class Calibracion
                     control.ModeloArma = 3
                 End If
                 MyControlGlobal.DiccionarioControles.Add(Id_nodo, control)
-                ' A restored result reuses the parent node's folder, as BT_Next_Click does at 811.
+                ' A restored result reuses the parent node's folder, as BT_Next_Click does.
                 MyControlGlobal.DiccionarioRutas.Add(Id_nodo, MyControlGlobal.DiccionarioRutas.Item(nd.Tag))
                 Dim mycontrolg As New ControlGlobal(MyControlGlobal.DiccionarioRutas, MyControlGlobal.DiccionarioControles, MyControlGlobal.BdMash)
                 control.MyControlGlobal = mycontrolg
@@ -139,7 +139,7 @@ Public Class Calibracion
             Using archivoDat As StreamWriter = New StreamWriter(Path.Combine(ruta, "Dglanes.dat"), False, System.Text.Encoding.Default)
                 archivoDat.WriteLine("DATOS DEL ESQUEMA DE DESAGREGACIÓN ESPACIAL")
                 archivoDat.WriteLine("Número de estaciones principales(E.P)")
-                ' Each principal heads exactly one group, so the group count at 451 equals the
+                ' Each principal heads exactly one group, so the group count written below equals the
                 ' principal count.
                 archivoDat.WriteLine(CB_principales.Items.Count)
                 archivoDat.WriteLine("Orden de las E.P em el archivo de aportaciones")
@@ -154,7 +154,7 @@ Public Class Calibracion
                 Next j
                 archivoDat.WriteLine(linea)
                 ' Seeds the saved string with the principals' 1-based positions. Example:
-                ' "3<tab>5<tab>" becomes "3 5,". Group fields are appended at 479 in the same
+                ' "3<tab>5<tab>" becomes "3 5,". Group fields are appended below in the same
                 ' order.
                 _auxstrin = Replace(linea.TrimEnd(ControlChars.Tab) & ",", vbTab, " ")
                 archivoDat.WriteLine("Número de grupos de desagregación")
@@ -376,7 +376,7 @@ sigiter:
             Exit Sub
         End If
 
-        ' LB_Sin is rebuilt at 666 from _vectNamesMod, so clearing it here loses nothing.
+        ' LB_Sin is rebuilt at the end from _vectNamesMod, so clearing it here loses nothing.
         LB_Sin.Items.Clear()
 
         ' A copy of the selection, as in Button1_Click.
@@ -440,8 +440,8 @@ sigiter:
                 MsgBox("Todas las estaciones secundarias no están asignadas a alguna estación principal.")
                 Exit Sub
             Else
-                ' Besides writing Dglanes.dat, this sets _auxstrin, which the database record at
-                ' 814 depends on. If the file cannot be written the click ends here, as with the
+                ' Besides writing Dglanes.dat, this sets _auxstrin, which the database record below
+                ' depends on. If the file cannot be written the click ends here, as with the
                 ' other input files.
                 If Not EscrituraDglanes() Then Exit Sub
             End If
@@ -575,7 +575,7 @@ sigiter:
         Dim sqli As String =
             "INSERT INTO MW_Esquema(Id_nodo, Id_Parent, Nivel, Opc_Indice, Opc_Cadena, Nombre_Nodo) VALUES "
         ' The node name uses the child count before the node is added, so it matches the text of
-        ' the node added at 838.
+        ' the node added below.
         sqli &=
             "('" & id.ToString() & "','" & nd.Tag.ToString() & "', 8, " & tipp & ", '" & AR & "," & _auxstrin & "', '" &
             "Resultados Calib. " & (nd.Nodes.Count + 1) & "')"
