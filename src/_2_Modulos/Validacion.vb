@@ -339,9 +339,9 @@ Namespace _2_Modulos
                             End If
                             apoCadenaEstad = My.Computer.FileSystem.ReadAllText(apoCadenaEstad, System.Text.Encoding.Default)
                             'partimos en trozos el string
-                            Dim apoStrfInal() As String = Split(apoCadenaEstad, vbCrLf)
-                            For i = 3 To apoStrfInal.Length - 2
-                                sw.WriteLine(apoStrfInal(i))
+                            Dim apoStrFinal() As String = Split(apoCadenaEstad, vbCrLf)
+                            For i = 3 To apoStrFinal.Length - 2
+                                sw.WriteLine(apoStrFinal(i))
                             Next i
                         Else 'no hay desagregacion espacial
                             sw.WriteLine("NÚMERO DE ESTACIONES PRINCIPALES(E.P)")
@@ -537,9 +537,9 @@ Namespace _2_Modulos
                             End If
                             apoCadenaEstad = My.Computer.FileSystem.ReadAllText(apoCadenaEstad, System.Text.Encoding.Default)
                             'partimos en trozos el string
-                            Dim apoStrfInal() As String = Split(apoCadenaEstad, vbCrLf)
-                            For i = 3 To apoStrfInal.Length - 2
-                                sw.WriteLine(apoStrfInal(i))
+                            Dim apoStrFinal() As String = Split(apoCadenaEstad, vbCrLf)
+                            For i = 3 To apoStrFinal.Length - 2
+                                sw.WriteLine(apoStrFinal(i))
                             Next i
                         Else 'no hay desagregacion espacial
                             sw.WriteLine("NÚMERO DE ESTACIONES PRINCIPALES(E.P)")
@@ -739,9 +739,9 @@ Namespace _2_Modulos
                             End If
                             apoCadenaEstad = My.Computer.FileSystem.ReadAllText(apoCadenaEstad, System.Text.Encoding.Default)
                             'partimos en trozos el string
-                            Dim apoStrfInal() As String = Split(apoCadenaEstad, vbCrLf)
-                            For i = 3 To apoStrfInal.Length - 2
-                                sw.WriteLine(apoStrfInal(i))
+                            Dim apoStrFinal() As String = Split(apoCadenaEstad, vbCrLf)
+                            For i = 3 To apoStrFinal.Length - 2
+                                sw.WriteLine(apoStrFinal(i))
                             Next i
                         Else 'no hay desagregacion espacial
                             sw.WriteLine("NÚMERO DE ESTACIONES PRINCIPALES(E.P)")
@@ -852,9 +852,9 @@ Namespace _2_Modulos
                             End If
                             apoCadenaEstad = My.Computer.FileSystem.ReadAllText(apoCadenaEstad, System.Text.Encoding.Default)
                             'partimos en trozos el string
-                            Dim apoStrfInal() As String = Split(apoCadenaEstad, vbCrLf)
-                            For i = 3 To apoStrfInal.Length - 2
-                                sw.WriteLine(apoStrfInal(i))
+                            Dim apoStrFinal() As String = Split(apoCadenaEstad, vbCrLf)
+                            For i = 3 To apoStrFinal.Length - 2
+                                sw.WriteLine(apoStrFinal(i))
                             Next i
                         Else 'no hay desagregacion espacial
                             sw.WriteLine("NÚMERO DE ESTACIONES PRINCIPALES(E.P)")
